@@ -3,4 +3,5 @@
 set -e
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+bash stubs/lookupservice/prepare.sh
 xvfb-run -a -s "-screen 0 1280x1024x24" dotnet test tests/lanritix.Tests.vbproj

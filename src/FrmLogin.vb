@@ -140,6 +140,7 @@ Public Class FrmLogin
             xmlOut = Data.SendData(sXMLUrl, "Login", txtLogin.Text & ";" & txtPassword.Text, 30000)
         End If
 
+        bCommError = IsNothing(xmlOut)
         ProcessXmlResponse(xmlOut)
 
         If Len(ErrorDescription) <> 0 Then
@@ -300,7 +301,7 @@ Public Class FrmLogin
     Private Sub TxtPassword_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPassword.KeyPress
         If Asc(e.KeyChar) = 13 Then
             Try
-                Login()
+                ProcessLogin()
             Catch ex As Exception
             End Try
         End If

@@ -1,7 +1,10 @@
+Imports System.Reflection
 Imports System.Threading
 
-' Runs a test body on its own STA thread, as the program's UI thread would be, and answers the
-' message boxes it opens as a user would: each open dialog is read and its button pressed.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' Runs a test body on its own STA thread, as the program's UI thread would be, and acts as the
+' user: clicks, leaves boxes and answers the dialogs a job opens.
 Public Module Ui
     Public Sub Run(ByVal body As Action)
         Dim failure As Exception = Nothing
@@ -19,6 +22,85 @@ Public Module Ui
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
         t.Join()
-        If failure IsNot Nothing Then Throw New Exception("UI thread failed", failure)
+        If failure IsNot Nothing Then Throw New Exception("UI thread failed: " & failure.Message, failure)
     End Sub
+
+    ' A fresh user starting the program anew: no saved preferences, no state of an earlier run.
+    Public Sub ResetSettings()
+        globals.LoginStatus = False
+        globals.ErrorDescription = Nothing
+        Try
+            DeleteSetting("DesktopChecker")
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ' Raises a control's own event method, as Windows does for a user's action (Click, DoubleClick,
+    ' Validated when the user leaves a box).
+    Public Sub Raise(ByVal target As Object, ByVal eventMethod As String, Optional ByVal args As EventArgs = Nothing)
+        Dim m = target.GetType().GetMethod(eventMethod, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+        m.Invoke(target, New Object() {If(args, EventArgs.Empty)})
+    End Sub
+
+    ' Calls a form's own handler or method by name (Private ones included).
+    Public Function CallOn(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
+        Dim m = target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+        Return m.Invoke(target, args)
+    End Function
 End Module
+
+' Answers, as a user would, each dialog that opens while it is in use. Message boxes: their text
+' is recorded and the button that reply returns is pressed ("Yes" or "OK" when reply says Nothing).
+' Input boxes: the text reply returns is typed and OK pressed (Nothing presses Cancel). Any other
+' dialog is handed to reply and then closed.
+Public Class Answers
+    Implements IDisposable
+
+    Public ReadOnly Said As New List(Of String)
+    Private ReadOnly reply As Func(Of Form, String, String)
+    Private ReadOnly handled As New HashSet(Of Form)
+    Private WithEvents timer As New System.Windows.Forms.Timer With {.Interval = 50}
+
+    Public Sub New(Optional ByVal reply As Func(Of Form, String, String) = Nothing)
+        Me.reply = If(reply, Function(f, t) Nothing)
+        timer.Start()
+    End Sub
+
+    Private Sub Tick(sender As Object, e As EventArgs) Handles timer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.Visible AndAlso f.Modal AndAlso Not handled.Contains(f) Then
+                handled.Add(f)
+                Answer(f)
+            End If
+        Next
+    End Sub
+
+    Private Sub Answer(ByVal f As Form)
+        Dim buttons = f.Controls.OfType(Of Button)().ToList()
+        Dim textField = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+        If textField IsNot Nothing Then
+            Dim text = CStr(textField.GetValue(f))
+            Said.Add(text)
+            Dim pressed = If(reply(f, text), If(buttons.Any(Function(b) b.Text = "Yes"), "Yes", "OK"))
+            buttons.First(Function(b) b.Text = pressed).PerformClick()
+        ElseIf f.Controls.OfType(Of TextBox)().Count = 1 AndAlso buttons.Any(Function(b) b.Text = "Cancel") AndAlso f.Controls.OfType(Of Label)().Any() Then
+            Dim prompt = f.Controls.OfType(Of Label)().First().Text
+            Said.Add(prompt)
+            Dim typed = reply(f, prompt)
+            If typed Is Nothing Then
+                buttons.First(Function(b) b.Text = "Cancel").PerformClick()
+            Else
+                f.Controls.OfType(Of TextBox)().First().Text = typed
+                buttons.First(Function(b) b.Text = "OK").PerformClick()
+            End If
+        Else
+            Said.Add(f.Text)
+            reply(f, f.Text)
+            If f.Visible Then f.Close()
+        End If
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        timer.Dispose()
+    End Sub
+End Class
