@@ -552,7 +552,8 @@ Partial Public Class FrmTPSCheck
         ' A field starting with a double quote is joined with the following fields up to the first
         ' one ending in a double quote, with the separator put back between them. A quoted value
         ' containing the split character therefore stays one cell. The quotes themselves are
-        ' removed.
+        ' removed, and so are the fields left over at the end once joined.
+        Dim iJoined As Integer = 0
         For i = 0 To sSplitted.Length - 1
             sLeft = Strings.Left(sSplitted(i), 1)
             If sLeft = """" Then
@@ -573,11 +574,13 @@ Partial Public Class FrmTPSCheck
                             Next
                         Next
                         ' Stops the search for a closing quote once one has been found.
+                        iJoined += j - i
                         j = sSplitted.Length - 1
                     End If
                 Next
             End If
         Next
+        ReDim Preserve sSplitted(sSplitted.Length - 1 - iJoined)
         Return sSplitted
     End Function
 

@@ -93,6 +93,14 @@ Public Class Answers
                 f.Controls.OfType(Of TextBox)().First().Text = typed
                 buttons.First(Function(b) b.Text = "OK").PerformClick()
             End If
+        ElseIf buttons.Any(Function(b) b.Text = "Open" OrElse b.Text = "Save") Then
+            ' A file dialog: the reply is the file's path, after "N|" to pick the Nth file type.
+            Said.Add(f.Text)
+            Dim chosen = reply(f, f.Text).Split("|"c)
+            Dim combos = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ToList()
+            If chosen.Length > 1 Then combos.First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDownList).SelectedIndex = CInt(chosen(0)) - 1
+            combos.First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = chosen.Last()
+            buttons.First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
         Else
             Said.Add(f.Text)
             reply(f, f.Text)
