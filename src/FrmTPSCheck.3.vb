@@ -213,7 +213,7 @@ Partial Public Class FrmTPSCheck
 
             If chkColumnFlag.Checked = True Then
 
-                If Not (dataGridView.Columns.Contains("TPSFlag")) Then
+                If Not (dataGridView.Columns.Contains("TPSflag")) Then
                     dataGridView.Columns.Add("TPSflag", "TPS flag")
                 End If
 

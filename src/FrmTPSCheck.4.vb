@@ -113,7 +113,7 @@ Partial Public Class FrmTPSCheck
 
                         ' Added once, so later runs reuse the column. FlagMPSDGWCell writes to it
                         ' by the name "MPSflag".
-                        If Me.chkColumnFlag.Checked AndAlso Not dataGridView.Columns.Contains("MPSFlag") Then dataGridView.Columns.Add("MPSflag", "MPS flag")
+                        If Me.chkColumnFlag.Checked AndAlso Not dataGridView.Columns.Contains("MPSflag") Then dataGridView.Columns.Add("MPSflag", "MPS flag")
 
                         While (iCurrentRows < iNumerOfRowsToCheck) And Not blStopChecking And iRowIndex <= iEndCheck
 

@@ -101,7 +101,7 @@ Partial Public Class FrmTPSCheck
 
                 'IF FLAG BUT THERE'S NRO FLAG COLUMN, ADD IT CANNOT BE 2 COLUMNS!!
                 'OTHERWISE THE DataBoundGridView won't sort !
-                If chkColumnFlag.Checked AndAlso dataGridView.Columns.Contains("Dupflag") = False Then
+                If chkColumnFlag.Checked AndAlso dataGridView.Columns.Contains("DupFlag") = False Then
                     Log("new flag column added")
                     dataGridView.Columns.Add("DupFlag", "Dup flag")
                 End If

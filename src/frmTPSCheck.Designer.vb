@@ -208,8 +208,6 @@ Partial Class FrmTPSCheck
         'chkColumnFlag
         '
         Me.chkColumnFlag.BackColor = System.Drawing.Color.Transparent
-        Me.chkColumnFlag.Checked = True
-        Me.chkColumnFlag.CheckState = System.Windows.Forms.CheckState.Checked
         Me.chkColumnFlag.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkColumnFlag.Font = New System.Drawing.Font("Arial", 8.5!)
         Me.chkColumnFlag.ForeColor = System.Drawing.Color.Black
@@ -223,8 +221,6 @@ Partial Class FrmTPSCheck
         'chkAutoFlag
         '
         Me.chkAutoFlag.BackColor = System.Drawing.Color.Transparent
-        Me.chkAutoFlag.Checked = True
-        Me.chkAutoFlag.CheckState = System.Windows.Forms.CheckState.Checked
         Me.chkAutoFlag.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkAutoFlag.Font = New System.Drawing.Font("Arial", 8.5!, System.Drawing.FontStyle.Italic)
         Me.chkAutoFlag.ForeColor = System.Drawing.Color.Black
@@ -252,8 +248,6 @@ Partial Class FrmTPSCheck
         'chkCopy
         '
         Me.chkCopy.BackColor = System.Drawing.Color.White
-        Me.chkCopy.Checked = True
-        Me.chkCopy.CheckState = System.Windows.Forms.CheckState.Checked
         Me.chkCopy.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkCopy.Font = New System.Drawing.Font("Arial", 8.5!)
         Me.chkCopy.ForeColor = System.Drawing.Color.Black
@@ -268,8 +262,6 @@ Partial Class FrmTPSCheck
         'ChkColor
         '
         Me.ChkColor.BackColor = System.Drawing.Color.Transparent
-        Me.ChkColor.Checked = True
-        Me.ChkColor.CheckState = System.Windows.Forms.CheckState.Checked
         Me.ChkColor.Cursor = System.Windows.Forms.Cursors.Hand
         Me.ChkColor.Font = New System.Drawing.Font("Arial", 8.5!)
         Me.ChkColor.ForeColor = System.Drawing.Color.Black
@@ -313,8 +305,6 @@ Partial Class FrmTPSCheck
         'chkProgression
         '
         Me.chkProgression.BackColor = System.Drawing.Color.Transparent
-        Me.chkProgression.Checked = True
-        Me.chkProgression.CheckState = System.Windows.Forms.CheckState.Checked
         Me.chkProgression.Cursor = System.Windows.Forms.Cursors.Hand
         Me.chkProgression.Font = New System.Drawing.Font("Arial", 8.5!)
         Me.chkProgression.ForeColor = System.Drawing.Color.Black
@@ -886,8 +876,6 @@ Partial Class FrmTPSCheck
         'chkCTPS
         '
         Me.chkCTPS.AutoSize = True
-        Me.chkCTPS.Checked = True
-        Me.chkCTPS.CheckState = System.Windows.Forms.CheckState.Checked
         Me.chkCTPS.Font = New System.Drawing.Font("Arial", 10.0!)
         Me.chkCTPS.Location = New System.Drawing.Point(285, 52)
         Me.chkCTPS.Name = "chkCTPS"
@@ -899,8 +887,6 @@ Partial Class FrmTPSCheck
         'chkTPS
         '
         Me.chkTPS.AutoSize = True
-        Me.chkTPS.Checked = True
-        Me.chkTPS.CheckState = System.Windows.Forms.CheckState.Checked
         Me.chkTPS.Font = New System.Drawing.Font("Arial", 10.0!)
         Me.chkTPS.Location = New System.Drawing.Point(161, 52)
         Me.chkTPS.Name = "chkTPS"

@@ -57,6 +57,8 @@ Public Class Answers
     Implements IDisposable
 
     Public ReadOnly Said As New List(Of String)
+    ' The path a file dialog is answered with, when reply gives none.
+    Public FilePath As String
     Private ReadOnly reply As Func(Of Form, String, String)
     Private ReadOnly handled As New HashSet(Of Form)
     Private WithEvents timer As New System.Windows.Forms.Timer With {.Interval = 50}
@@ -67,6 +69,7 @@ Public Class Answers
     End Sub
 
     Private Sub Tick(sender As Object, e As EventArgs) Handles timer.Tick
+        handled.RemoveWhere(Function(f) Not f.Visible)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If f.Visible AndAlso f.Modal AndAlso Not handled.Contains(f) Then
                 handled.Add(f)
@@ -82,30 +85,40 @@ Public Class Answers
             Dim text = CStr(textField.GetValue(f))
             Said.Add(text)
             Dim pressed = If(reply(f, text), If(buttons.Any(Function(b) b.Text = "Yes"), "Yes", "OK"))
-            buttons.First(Function(b) b.Text = pressed).PerformClick()
+            Press(f, If(buttons.FirstOrDefault(Function(b) b.Text = pressed), buttons.First()))
         ElseIf f.Controls.OfType(Of TextBox)().Count = 1 AndAlso buttons.Any(Function(b) b.Text = "Cancel") AndAlso f.Controls.OfType(Of Label)().Any() Then
             Dim prompt = f.Controls.OfType(Of Label)().First().Text
             Said.Add(prompt)
             Dim typed = reply(f, prompt)
             If typed Is Nothing Then
-                buttons.First(Function(b) b.Text = "Cancel").PerformClick()
+                Press(f, buttons.First(Function(b) b.Text = "Cancel"))
             Else
                 f.Controls.OfType(Of TextBox)().First().Text = typed
-                buttons.First(Function(b) b.Text = "OK").PerformClick()
+                Press(f, buttons.First(Function(b) b.Text = "OK"))
             End If
         ElseIf buttons.Any(Function(b) b.Text = "Open" OrElse b.Text = "Save") Then
             ' A file dialog: the reply is the file's path, after "N|" to pick the Nth file type.
             Said.Add(f.Text)
-            Dim chosen = reply(f, f.Text).Split("|"c)
+            Dim chosen = If(reply(f, f.Text), FilePath).Split("|"c)
             Dim combos = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ToList()
             If chosen.Length > 1 Then combos.First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDownList).SelectedIndex = CInt(chosen(0)) - 1
             combos.First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = chosen.Last()
-            buttons.First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+            Press(f, buttons.First(Function(b) b.Text = "Open" OrElse b.Text = "Save"))
         Else
             Said.Add(f.Text)
             reply(f, f.Text)
-            If f.Visible Then f.Close()
+            Dim ok = buttons.FirstOrDefault(Function(b) b.Text = "OK")
+            If ok IsNot Nothing AndAlso f.Visible Then
+                Press(f, ok)
+            ElseIf f.Visible Then
+                f.Close()
+            End If
         End If
+    End Sub
+
+    ' Pressed once this tick is over, so that a dialog the press opens is answered in turn.
+    Private Sub Press(ByVal f As Form, ByVal b As Button)
+        f.BeginInvoke(New Action(AddressOf b.PerformClick))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
