@@ -63,23 +63,24 @@ Partial Public Class FrmTPSCheck
                 '[1] Getting Column to check
                 Log("# Getting columns to check")
 
-                ' The first combo's index is shifted by one to give the grid column, while later
-                ' combos use their index as is. In later combos, index 0 means no column.
+                ' The first combo's index is the grid column, as its item 0 stands for column 0,
+                ' while later combos hold "<None>" before that item, so their index is one above
+                ' the grid column. In later combos, index 0 means no column.
                 If dufirst.SelectedIndex >= 0 Then
                     Log("dufirst = " & dufirst.SelectedIndex)
-                    icollist(0) = dufirst.SelectedIndex + 1
+                    icollist(0) = dufirst.SelectedIndex
 
                     ' A later column is used only if every earlier one is set. For example, with
                     ' the second combo empty, the third and fourth are ignored. A -1 entry ends
                     ' the column list for RowsAreTheSame.
                     If dusecond.SelectedIndex >= 1 Then
-                        icollist(1) = dusecond.SelectedIndex
+                        icollist(1) = dusecond.SelectedIndex - 1
 
                         If duthird.SelectedIndex >= 1 Then
-                            icollist(2) = duthird.SelectedIndex
+                            icollist(2) = duthird.SelectedIndex - 1
 
                             If dufourth.SelectedIndex >= 1 Then
-                                icollist(3) = dufourth.SelectedIndex
+                                icollist(3) = dufourth.SelectedIndex - 1
                             Else
                                 icollist(3) = -1
                             End If
@@ -201,12 +202,15 @@ Partial Public Class FrmTPSCheck
                             End While
 
                             ' Only a row followed by at least one match is labelled as an
-                            ' original. Rows without duplicates keep an empty "top" cell.
+                            ' original. Rows without duplicates get a blank, which sorts below the
+                            ' labels (Mono sorts an empty cell above them in descending order).
                             If sametopdup Then
                                 dup_rowcounter += 1
                                 dataGridView.Rows(startrow).Cells("top").Value = "DUP (" & _
                                                                                     dup_rowcounter & _
                                                                                     " - Original)"
+                            Else
+                                dataGridView.Rows(startrow).Cells("top").Value = " "
                             End If
 
                             'Move to the next non duped record

@@ -28,6 +28,7 @@ Public Module Ui
     ' A fresh user starting the program anew: no saved preferences, no state of an earlier run.
     Public Sub ResetSettings()
         globals.LoginStatus = False
+        globals.blSourceIsDGW = False
         globals.ErrorDescription = Nothing
         Try
             DeleteSetting("DesktopChecker")
