@@ -5,6 +5,8 @@
 set -e
 cd "$(dirname "$0")"
 dotnet build -v q -nologo src/lanritix.vbproj
+dotnet build -v q -nologo stubs/com/com.vbproj
+cp -n stubs/com/bin/Debug/net48/*.dll src/bin/Debug/net48/
 bash stubs/lookupservice/prepare.sh
 accounts=${1:-$(mktemp)}
 tps=${2:-stubs/lookupservice/data/tps.txt}

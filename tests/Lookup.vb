@@ -20,14 +20,14 @@ Public Class Lookup
         Dim args = String.Format("""{0}"" 0 ""{1}"" ""{2}"" ""{3}"" ""{4}""", Path.Combine(stub, "bin", "Debug", "net10.0", "lookupservice.dll"),
                                  Path.Combine(stub, "cert.pfx"), Path.Combine(dir, "accounts"), Path.Combine(dir, "tps"), Path.Combine(dir, "mps"))
         If version IsNot Nothing Then args &= " " & version & " " & location
-        process = Process.Start(New ProcessStartInfo("dotnet", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        process = Process.Start(New ProcessStartInfo("dotnet", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
         Dim line = process.StandardOutput.ReadLine()
         Dim seen = line
         While line IsNot Nothing AndAlso Not line.StartsWith("listening on ")
             line = process.StandardOutput.ReadLine()
             seen &= vbLf & line
         End While
-        If line Is Nothing Then Throw New Exception("the lookup stand-in did not start: " & seen)
+        If line Is Nothing Then Throw New Exception("the lookup stand-in did not start: " & seen & process.StandardError.ReadToEnd())
         Port = CInt(line.Split(" "c).Last())
     End Sub
 

@@ -53,7 +53,7 @@ End Module
 ' Answers, as a user would, each dialog that opens while it is in use. Message boxes: their text
 ' is recorded and the button that reply returns is pressed ("Yes" or "OK" when reply says Nothing).
 ' Input boxes: the text reply returns is typed and OK pressed (Nothing presses Cancel). Any other
-' dialog is handed to reply and then closed.
+' dialog is handed to reply and then closed, unless reply says "keep" (and closes it itself).
 Public Class Answers
     Implements IDisposable
 
@@ -107,7 +107,7 @@ Public Class Answers
             Press(f, buttons.First(Function(b) b.Text = "Open" OrElse b.Text = "Save"))
         Else
             Said.Add(f.Text)
-            reply(f, f.Text)
+            If reply(f, f.Text) = "keep" Then Return
             Dim ok = buttons.FirstOrDefault(Function(b) b.Text = "OK")
             If ok IsNot Nothing AndAlso f.Visible Then
                 Press(f, ok)
