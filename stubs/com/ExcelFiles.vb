@@ -88,7 +88,8 @@ Namespace Excel
                 Dim used = sheet.UsedRange
                 Dim lines As New List(Of String)
                 For r = 1 To used.Bottom
-                    lines.Add(String.Join(",", Enumerable.Range(1, used.Right).Select(Function(c) Quote(sheet.GetValue(r, c)))))
+                    Dim row = r
+                    lines.Add(String.Join(",", Enumerable.Range(1, used.Right).Select(Function(c) Quote(sheet.GetValue(row, c)))))
                 Next
                 File.WriteAllLines(path, lines)
                 Return
