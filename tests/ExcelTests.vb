@@ -21,8 +21,7 @@ Public Class ExcelTests
     ' Opens the file with Excel from the Open button's menu, then ticks the header row box.
     Private Shared Function OpenWithExcel(ByVal s As Lookup, ByVal a As Answers, ByVal text As String, Optional ByVal tab As Integer = 0) As FrmTPSCheck
         Dim main = If(globals.Frm, s.LogIn("alice", "secret"))
-        main.TabControlEX1.SelectedIndex = tab
-        Ui.Raise(main.TabControlEX1, "OnClick")
+        Ui.SelectTab(main, main.TabControlEX1.TabPages(tab))
         a.FilePath = GridTests.TempFile("people.csv", text)
         main.OpenFileWithExcelToolStripMenuItem.PerformClick()
         main.chkHeaders.Checked = True
@@ -182,6 +181,11 @@ Public Class ExcelTests
                                Assert.Equal({CByte(255), CByte(0), CByte(0)}, rgb)
                            End Using
                        Next
+                       ' Excel opens what it saved.
+                       a.FilePath = a.FilePath.Split("|"c)(1).Replace(".txt", ".xlsx")
+                       main.OpenFileWithExcelToolStripMenuItem.PerformClick()
+                       Assert.Equal("excel2007.xlsx [Sheet1]", main.lblXLfilename.Text)
+                       Assert.Equal("01632960001", Cell(2, 2))
                    End Using
                End Sub)
     End Sub
@@ -191,16 +195,8 @@ Public Class ExcelTests
         Ui.Run(Sub()
                    Ui.ResetSettings()
                    globals.Frm = Nothing
-                   Using s As New Lookup("alice;secret;1;100;40;0;0"), a As New Answers(Function(f, t)
-                                                                                             If TypeOf f Is frmAbout Then
-                                                                                                 f.BeginInvoke(New Action(Sub()
-                                                                                                                              Ui.Raise(DirectCast(f, frmAbout).lblCopyright, "OnDoubleClick")
-                                                                                                                              f.Close()
-                                                                                                                          End Sub))
-                                                                                                 Return "keep"
-                                                                                             End If
-                                                                                             Return Nothing
-                                                                                         End Function)
+                   Using s As New Lookup("alice;secret;1;100;40;0;0"),
+                         a As New Answers(Function(f, t) If(TypeOf f Is frmAbout, Answers.Later(f, Sub() Ui.Raise(DirectCast(f, frmAbout).lblCopyright, "OnDoubleClick")), Nothing))
                        Dim main = s.LogIn("alice", "secret")
                        main.aboutLanritixToolStripMenuItem.PerformClick()
                        Assert.Equal("Telephone", Cell(1, 1))

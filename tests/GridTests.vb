@@ -22,10 +22,6 @@ Public Class GridTests
         a.Said.Clear()
     End Sub
 
-    Private Shared Function Column(ByVal main As FrmTPSCheck, ByVal name As String) As String()
-        Return main.dataGridView.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(name).Value)).ToArray()
-    End Function
-
     <Fact>
     Public Sub CheckOneNumber()
         Ui.Run(Sub()
@@ -153,8 +149,7 @@ Public Class GridTests
 
                        ' Switching tabs asks the service for the credits too.
                        main.lblMpsCreditsBalance.Text = "?"
-                       main.TabControlEX1.SelectedTab = main.tabMPS
-                       Ui.Raise(main.TabControlEX1, "OnClick")
+                       Ui.SelectTab(main, main.tabMPS)
                        Assert.Equal("40 credits", main.lblMpsCreditsBalance.Text)
                    End Using
                End Sub)

@@ -7,18 +7,13 @@ Public Class MpsDupTests
 
     Private Shared Function OpenMps(ByVal s As Lookup, ByVal a As Answers, ByVal file As String) As FrmTPSCheck
         Dim main = If(globals.Frm, s.LogIn("alice", "secret"))
-        main.TabControlEX1.SelectedTab = main.tabMPS
-        Ui.Raise(main.TabControlEX1, "OnClick")
+        Ui.SelectTab(main, main.tabMPS)
         GridTests.OpenInGrid(main, file, a)
         main.txtColName.SelectedIndex = 1
         main.txtColFirstname.SelectedIndex = 2
         main.txtColAddress.SelectedIndex = 3
         main.txtColPostcode.SelectedIndex = 4
         Return main
-    End Function
-
-    Private Shared Function Cells(ByVal main As FrmTPSCheck, ByVal col As Object) As String()
-        Return main.dataGridView.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(col).Value)).ToArray()
     End Function
 
     <Fact>
@@ -34,7 +29,7 @@ Public Class MpsDupTests
                        Assert.Equal({"Is the mapping correct?", "4 rows checked and 2 MPS addresses found."}, a.Said)
                        Assert.Equal("4 / 2 MPS", main.txtMPSChecked.Text)
                        Assert.Equal("5", main.txtRowStart.Text)
-                       Assert.Equal({"MPS", Nothing, "MPS", Nothing}, Cells(main, "MPSflag"))
+                       Assert.Equal({"MPS", Nothing, "MPS", Nothing}, Column(main, "MPSflag"))
                        Assert.Equal(main.btnColorTPS.BackColor, main.dataGridView.Rows(0).Cells(2).Style.BackColor)
                        Assert.Equal(main.btnColorOK.BackColor, main.dataGridView.Rows(1).Cells(4).Style.BackColor)
 
@@ -44,7 +39,7 @@ Public Class MpsDupTests
                        main.chkColumnFlag.Checked = False
                        main.ChkFlag.Checked = True
                        main.btnMPSCheck.PerformClick()
-                       Assert.Equal({"MPSSmith", "Smith", "MPSAcme Ltd", "Brown"}, Cells(main, 1))
+                       Assert.Equal({"MPSSmith", "Smith", "MPSAcme Ltd", "Brown"}, Column(main, 1))
 
                        ' Replaced by "MPS", then the last credits spent: the program says so.
                        a.Said.Clear()
@@ -52,7 +47,7 @@ Public Class MpsDupTests
                        main.ChkFlag.Checked = False
                        main.ChkReplace.Checked = True
                        main.btnMPSCheck.PerformClick()
-                       Assert.Equal({"MPS", "Smith", "MPS", "Brown"}, Cells(main, 1))
+                       Assert.Equal({"MPS", "Smith", "MPS", "Brown"}, Column(main, 1))
                        Assert.Contains(a.Said, Function(t) t.StartsWith("You have no credits left."))
                    End Using
                    Using s As New Lookup("alice;secret;1;100;12;0;0", "", Register), a As New Answers
@@ -65,7 +60,7 @@ Public Class MpsDupTests
                        main.ChkReplace.Checked = False
                        main.ChkDelete.Checked = True
                        main.btnMPSCheck.PerformClick()
-                       Assert.Equal({"", "Smith", "", "Brown"}, Cells(main, 1))
+                       Assert.Equal({"", "Smith", "", "Brown"}, Column(main, 1))
                    End Using
                End Sub)
     End Sub
@@ -123,8 +118,7 @@ Public Class MpsDupTests
 
     Private Shared Function OpenDup(ByVal s As Lookup, ByVal a As Answers, ByVal file As String) As FrmTPSCheck
         Dim main = If(globals.Frm, s.LogIn("alice", "secret"))
-        main.TabControlEX1.SelectedTab = main.tabdup
-        Ui.Raise(main.TabControlEX1, "OnClick")
+        Ui.SelectTab(main, main.tabdup)
         GridTests.OpenInGrid(main, file, a)
         main.dufirst.SelectedIndex = 1
         main.dusecond.SelectedIndex = 3
@@ -143,8 +137,8 @@ Public Class MpsDupTests
                        main.checkduplicate.PerformClick()
                        Assert.Equal({"Is the mapping correct?", "5 rows checked and 2 potential duplicates found."}, a.Said)
                        Assert.Contains("2 potential duplicates found", main.txtDupDisplay.Text)
-                       Assert.Equal({"1", "2", "3", "4", "5"}, Cells(main, 0))
-                       Assert.Equal({Nothing, "DUP (#1)", Nothing, "DUP (#1)", Nothing}, Cells(main, "DupFlag"))
+                       Assert.Equal({"1", "2", "3", "4", "5"}, Column(main, 0))
+                       Assert.Equal({Nothing, "DUP (#1)", Nothing, "DUP (#1)", Nothing}, Column(main, "DupFlag"))
                        Assert.Equal(main.btnColorTPS.BackColor, main.dataGridView.Rows(1).Cells(2).Style.BackColor)
                        Assert.Equal(main.btnColorOK.BackColor, main.dataGridView.Rows(4).Cells(1).Style.BackColor)
 
@@ -154,8 +148,8 @@ Public Class MpsDupTests
                        main.ChkFlag.Checked = True
                        main.ChkReplace.Checked = True
                        main.checkduplicate.PerformClick()
-                       Assert.Equal("Smith", Cells(main, 1)(0))
-                       Assert.Equal({"DUP Leeds", "DUP Smith", "DUP Smith ", "DUP leeds"}, Cells(main, 1).Skip(1).Take(2).Concat(Cells(main, 2).Skip(1).Take(2)).OrderBy(Function(t) t, StringComparer.Ordinal))
+                       Assert.Equal("Smith", Column(main, 1)(0))
+                       Assert.Equal({"DUP Leeds", "DUP Smith", "DUP Smith ", "DUP leeds"}, Column(main, 1).Skip(1).Take(2).Concat(Column(main, 2).Skip(1).Take(2)).OrderBy(Function(t) t, StringComparer.Ordinal))
 
                        ' Deleted duplicates; two boxes on one column are refused.
                        OpenDup(s, a, file)
@@ -163,7 +157,7 @@ Public Class MpsDupTests
                        main.ChkReplace.Checked = False
                        main.ChkDelete.Checked = True
                        main.checkduplicate.PerformClick()
-                       Assert.Equal({"Smith", Nothing, "Jones", Nothing, "Jones"}, Cells(main, 1))
+                       Assert.Equal({"Smith", Nothing, "Jones", Nothing, "Jones"}, Column(main, 1))
                        main.dusecond.SelectedIndex = 2
                        a.Said.Clear()
                        main.checkduplicate.PerformClick()

@@ -38,17 +38,12 @@ Public Class SystemTests
         Ui.Run(Sub()
                    Ui.ResetSettings()
                    Dim about As frmAbout = Nothing
-                   Using s As New Lookup("alice;secret;1;100;40;0;0"), a As New Answers(Function(f, t)
-                                                                                             If TypeOf f Is frmAbout Then
-                                                                                                 about = DirectCast(f, frmAbout)
-                                                                                                 f.BeginInvoke(New Action(Sub()
-                                                                                                                              Ui.Raise(about.lblVersion, "OnDoubleClick")
-                                                                                                                              f.Close()
-                                                                                                                          End Sub))
-                                                                                                 Return "keep"
-                                                                                             End If
-                                                                                             Return Nothing
-                                                                                         End Function)
+                   Using s As New Lookup("alice;secret;1;100;40;0;0"),
+                         a As New Answers(Function(f, t)
+                                              If TypeOf f IsNot frmAbout Then Return Nothing
+                                              about = DirectCast(f, frmAbout)
+                                              Return Answers.Later(f, Sub() Ui.Raise(about.lblVersion, "OnDoubleClick"))
+                                          End Function)
                        Dim main = s.LogIn("alice", "secret")
                        main.aboutLanritixToolStripMenuItem.PerformClick()
                        Assert.Equal("Version 6.1", about.lblVersion.Text)

@@ -43,10 +43,15 @@ Public Module Ui
         m.Invoke(target, New Object() {If(args, EventArgs.Empty)})
     End Sub
 
-    ' Calls a form's own handler or method by name (Private ones included).
-    Public Function CallOn(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
-        Dim m = target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
-        Return m.Invoke(target, args)
+    ' Clicks a tab of the main window, as a user switching service.
+    Public Sub SelectTab(ByVal main As FrmTPSCheck, ByVal tab As TabPage)
+        main.TabControlEX1.SelectedTab = tab
+        Raise(main.TabControlEX1, "OnClick")
+    End Sub
+
+    ' The values of one grid column, the new row left out.
+    Public Function Column(ByVal main As FrmTPSCheck, ByVal col As Object) As String()
+        Return main.dataGridView.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(col).Value)).ToArray()
     End Function
 End Module
 
@@ -116,6 +121,15 @@ Public Class Answers
             End If
         End If
     End Sub
+
+    ' A reply that acts on the dialog once this tick is over, then closes it.
+    Public Shared Function Later(ByVal f As Form, ByVal act As Action) As String
+        f.BeginInvoke(New Action(Sub()
+                                     act()
+                                     f.Close()
+                                 End Sub))
+        Return "keep"
+    End Function
 
     ' Pressed once this tick is over, so that a dialog the press opens is answered in turn.
     Private Sub Press(ByVal f As Form, ByVal b As Button)
