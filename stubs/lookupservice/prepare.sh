@@ -13,7 +13,8 @@ if [ ! -f "$certs/cert.pfx" ]; then
   openssl pkcs12 -export -passout pass: -inkey "$certs/key.pem" -in "$certs/cert.pem" -out "$certs/cert.pfx"
 fi
 cp "$certs/cert.pfx" "$here/cert.pfx"
-for c in "$HOME"/.config/.mono/certs/Trust/*.cer; do
-  [ -f "$c" ] && openssl x509 -inform DER -in "$c" -noout -subject 2>/dev/null | grep -q "CN *= *www.lookupservice.example" && rm -f "$c"
+for c in "$HOME"/.config/.mono/certs/Trust/* "$HOME"/.config/.mono/new-certs/Trust/*; do
+  [ -f "$c" ] && { openssl x509 -in "$c" -noout -subject 2>/dev/null || openssl x509 -inform DER -in "$c" -noout -subject 2>/dev/null; } \
+    | grep -q "CN *= *www.lookupservice.example" && rm -f "$c"
 done
 cert-sync --user "$certs/cert.pem" >/dev/null
