@@ -5,10 +5,16 @@ Public Class MpsDupTests
                              "Smith,Mary,1 High Street,AB1 2CD" & vbLf & "Acme Ltd,,5 Mill Road,XY9 8ZZ" & vbLf &
                              "Brown,Tom,9 Some Way,ZZ1 1ZZ" & vbLf
 
-    Private Shared Function OpenMps(ByVal s As Lookup, ByVal a As Answers, ByVal file As String) As FrmTPSCheck
+    ' Logs in once, switches to the tab and opens the file in the grid.
+    Private Shared Function OpenOn(ByVal tab As Integer, ByVal s As Lookup, ByVal a As Answers, ByVal file As String) As FrmTPSCheck
         Dim main = If(globals.Frm, s.LogIn("alice", "secret"))
-        Ui.SelectTab(main, main.tabMPS)
+        Ui.SelectTab(main, main.TabControlEX1.TabPages(tab))
         GridTests.OpenInGrid(main, file, a)
+        Return main
+    End Function
+
+    Private Shared Function OpenMps(ByVal s As Lookup, ByVal a As Answers, ByVal file As String) As FrmTPSCheck
+        Dim main = OpenOn(1, s, a, file)
         main.txtColName.SelectedIndex = 1
         main.txtColFirstname.SelectedIndex = 2
         main.txtColAddress.SelectedIndex = 3
@@ -117,9 +123,7 @@ Public Class MpsDupTests
                            "Smith,Leeds,4" & vbLf & "Jones,Hull,5" & vbLf
 
     Private Shared Function OpenDup(ByVal s As Lookup, ByVal a As Answers, ByVal file As String) As FrmTPSCheck
-        Dim main = If(globals.Frm, s.LogIn("alice", "secret"))
-        Ui.SelectTab(main, main.tabdup)
-        GridTests.OpenInGrid(main, file, a)
+        Dim main = OpenOn(2, s, a, file)
         main.dufirst.SelectedIndex = 1
         main.dusecond.SelectedIndex = 3
         Return main
