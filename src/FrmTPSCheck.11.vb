@@ -246,7 +246,7 @@ Partial Public Class FrmTPSCheck
                                 lRow = Mid(lRow, 1, Len(lRow) - 1)
 
                                 sResponse = CheckAddressBatch(sName, sFirstnames, sInitial)
-                                If sResponse = "ERROR" Then
+                                If Split(sResponse, "#")(0) = "ERROR" Then
                                     blStopChecking = True
                                 Else
 
@@ -458,6 +458,8 @@ TryAgain:
 
             ' Results are read back from MPSRegistered and Firstnames after this call.
             ProcessXmlResponse(xmlDoc)
+            sError = ErrorDescription
+            lErrNo = ErrorCode
 
             'results and info messages
             lblTPSCreditsBalance.Text = TpsBalanceDisplay
@@ -476,8 +478,8 @@ TryAgain:
             If Len(sError) Then MPSRegistered = "ERROR"
 
             Log("TPSPHONE result: " & MPSRegistered, False)
-            ' The format is "registered#firstnames". The caller splits it on '#', and "ERROR" on
-            ' its own stops the run.
+            ' The format is "registered#firstnames". The caller splits it on '#', and "ERROR" before the
+            ' '#' stops the run.
             CheckAddressBatch = MPSRegistered & "#" & Firstnames
             Application.DoEvents()
 

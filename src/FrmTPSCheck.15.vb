@@ -473,7 +473,7 @@ Partial Public Class FrmTPSCheck
 
     End Sub
 
-    Private Sub lblMpsCreditsBalance_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub lblMpsCreditsBalance_Click(ByVal sender As Object, ByVal e As EventArgs) Handles lblMpsCreditsBalance.Click
         Try
             ' Opens the link with the system's default handler. Any failure is ignored so the form
             ' keeps working.

@@ -277,9 +277,14 @@ Partial Public Class FrmTPSCheck
                             Dim iRow As String = Nothing
                             Dim iCol As String = Nothing
 
+                            If lMinimumCredit > TpsBalance + TpsCredits Then
+                                MsgBox("Not enough credits")
+                                blStopChecking = True
+                            End If
+
                             ' A batch holds at most iBatchSize numbers and stops growing when its
                             ' credit cost would pass the available balance.
-                            Do While iNumber < iBatchSize AndAlso i < iCheckNumber AndAlso iStart <= iEnd AndAlso Not blStopChecking AndAlso (iNumber * lMinimumCredit <= (TpsBalance + TpsCredits))
+                            Do While iNumber < iBatchSize AndAlso i < iCheckNumber AndAlso iStart <= iEnd AndAlso Not blStopChecking AndAlso ((iNumber + 1) * lMinimumCredit <= (TpsBalance + TpsCredits))
 
                                 If (Not IsNothing(dataGridView.Rows(iStart).Cells(iTelephone))) Then
                                     Dim sValue As String
@@ -316,7 +321,7 @@ Partial Public Class FrmTPSCheck
                                 sQuery = CheckNumberBatch(sNumber, False, -1)
 
                                 ' A service error ends the whole run, not just this batch.
-                                If sQuery = "ERROR" Then
+                                If Split(sQuery, "#")(0) = "ERROR" Then
                                     blStopChecking = True
                                     Log("CheckNumberBatch Error", False)
                                 Else

@@ -202,7 +202,7 @@ Partial Public Class FrmTPSCheck
                                 strResults = CheckAddressBatch(strTPSList, strFirsts, strInits)
 
                                 ' A service error ends the whole run, not just this batch.
-                                If strResults = "ERROR" Then
+                                If Split(strResults, "#")(0) = "ERROR" Then
                                     blStopChecking = True
                                 Else
 

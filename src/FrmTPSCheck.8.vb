@@ -234,7 +234,7 @@ Partial Public Class FrmTPSCheck
                             LogError("4ERROR ENCOUNTERED: ", Err, True)
                             Log("CheckNumberBatch done", False)
 
-                            If strResult = "ERROR" Then
+                            If Split(strResult, "#")(0) = "ERROR" Then
                                 blStopChecking = True
                                 Log("CheckNumberBatch Error", False)
                             Else

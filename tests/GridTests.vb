@@ -174,6 +174,25 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub TpsBatchBeyondTheCreditsScreensOnlyWhatTheyCover()
+        Ui.Run(Sub()
+                   Ui.ResetSettings()
+                   Dim file = TempFile("people.csv", People)
+                   Using s As New Lookup("alice;secret;1;7;40;0;0", Register), a As New Answers(Function(f, t) If(t = "Open", Nothing, "No"))
+                       Dim main = s.LogIn("alice", "secret")
+                       OpenInGrid(main, file, a)
+                       main.cmbTelephone.SelectedIndex = 2
+                       ' Both registers: two credits a number, so 7 credits cover three numbers.
+                       main.btntpsCheck.PerformClick()
+                       Assert.Equal("Not enough credits", a.Said(0))
+                       Assert.Equal({"TPS", "CTPS", "TPS/CTPS", Nothing, Nothing}, Column(main, "TPSflag"))
+                       Assert.Equal(Color.Empty, main.dataGridView.Rows(3).Cells(2).Style.BackColor)
+                       Assert.Equal("1 credits", main.lblTPSCreditsBalance.Text)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ExportTheGridAsCsv()
         Ui.Run(Sub()
                    Ui.ResetSettings()

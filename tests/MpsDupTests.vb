@@ -72,6 +72,24 @@ Public Class MpsDupTests
     End Sub
 
     <Fact>
+    Public Sub MpsBatchRefusedByTheServiceMarksNothing()
+        Ui.Run(Sub()
+                   Ui.ResetSettings()
+                   globals.Frm = Nothing
+                   Dim file = GridTests.TempFile("people.csv", People)
+                   Using s As New Lookup("alice;secret;1;100;4;0;0", "", Register), a As New Answers
+                       Dim main = OpenMps(s, a, file)
+                       ' Another session of the account spends one of the four credits first.
+                       Data.SendData(sXMLUrl, "MPSCheckBatch", "alice;secret;OTHER;No;;")
+                       main.btnMPSCheck.PerformClick()
+                       Assert.Contains("Not enough credits", a.Said)
+                       Assert.Equal({Nothing, Nothing, Nothing, Nothing}, Column(main, "MPSflag"))
+                       Assert.Equal(Color.Empty, main.dataGridView.Rows(1).Cells(4).Style.BackColor)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MappingMistakesAreRefusedAndSendNothing()
         Ui.Run(Sub()
                    Ui.ResetSettings()
