@@ -7,12 +7,13 @@ cd "$(dirname "$0")"
 dotnet build -v q -nologo src/lanritix.vbproj
 dotnet build -v q -nologo stubs/com/com.vbproj
 cp -n stubs/com/bin/Debug/net48/*.dll src/bin/Debug/net48/
+dotnet build -v q -nologo stubs/lookupservice/lookupservice.vbproj
 bash stubs/lookupservice/prepare.sh
 accounts=${1:-$(mktemp)}
 tps=${2:-stubs/lookupservice/data/tps.txt}
 mps=${3:-stubs/lookupservice/data/mps.txt}
 out=$(mktemp)
-dotnet stubs/lookupservice/bin/Debug/net10.0/lookupservice.dll 0 stubs/lookupservice/cert.pfx "$accounts" "$tps" "$mps" "${@:4}" >"$out" &
+dotnet stubs/lookupservice/bin/Debug/net10.0/lookupservice.dll 0 "$HOME/.config/lookupservice/cert.pfx" "$accounts" "$tps" "$mps" "${@:4}" >"$out" &
 lookup=$!
 trap 'kill $lookup 2>/dev/null' EXIT
 until grep -q "listening on" "$out"; do sleep 0.2; done

@@ -1,7 +1,8 @@
 Imports System.IO
 
 ' Starts the lookup service stand-in (stubs/lookupservice, built by test.sh) with the test's own
-' data files, on a free port of this machine.
+' data files, on a free port of this machine, with the certificate that test.sh made in the tests'
+' own home.
 Public Class Lookup
     Implements IDisposable
 
@@ -18,7 +19,7 @@ Public Class Lookup
         File.WriteAllText(Path.Combine(dir, "tps"), tps)
         File.WriteAllText(Path.Combine(dir, "mps"), mps)
         Dim args = String.Format("""{0}"" 0 ""{1}"" ""{2}"" ""{3}"" ""{4}""", Path.Combine(stub, "bin", "Debug", "net10.0", "lookupservice.dll"),
-                                 Path.Combine(stub, "cert.pfx"), Path.Combine(dir, "accounts"), Path.Combine(dir, "tps"), Path.Combine(dir, "mps"))
+                                 Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".config", "lookupservice", "cert.pfx"), Path.Combine(dir, "accounts"), Path.Combine(dir, "tps"), Path.Combine(dir, "mps"))
         If version IsNot Nothing Then args &= " " & version & " " & location
         process = Process.Start(New ProcessStartInfo("dotnet", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
         Dim line = process.StandardOutput.ReadLine()

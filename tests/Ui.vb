@@ -3,25 +3,40 @@ Imports System.Threading
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Runs a test body on its own STA thread, as the program's UI thread would be, and acts as the
-' user: clicks, leaves boxes and answers the dialogs a job opens.
+' Runs each test body on one STA thread with its message loop, as the program runs every form on
+' its one UI thread, and acts as the user: clicks, leaves boxes and answers the dialogs a job opens.
 Public Module Ui
-    Public Sub Run(ByVal body As Action)
-        Dim failure As Exception = Nothing
+    Private ReadOnly uiThread As Control = StartUiThread()
+
+    Private Function StartUiThread() As Control
+        Dim ready As New ManualResetEvent(False)
+        Dim marshal As Control = Nothing
         Dim t As New Thread(Sub()
-                                Try
-                                    body()
-                                Catch ex As Exception
-                                    failure = ex
-                                Finally
-                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                        f.Dispose()
-                                    Next
-                                End Try
+                                marshal = New Control()
+                                marshal.CreateControl()
+                                ready.Set()
+                                Application.Run()
                             End Sub)
+        t.IsBackground = True
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
-        t.Join()
+        ready.WaitOne()
+        Return marshal
+    End Function
+
+    Public Sub Run(ByVal body As Action)
+        Dim failure As Exception = Nothing
+        uiThread.Invoke(New Action(Sub()
+                                       Try
+                                           body()
+                                       Catch ex As Exception
+                                           failure = ex
+                                       Finally
+                                           For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                               f.Dispose()
+                                           Next
+                                       End Try
+                                   End Sub))
         If failure IsNot Nothing Then Throw New Exception("UI thread failed: " & failure.Message, failure)
     End Sub
 

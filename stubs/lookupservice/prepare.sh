@@ -1,9 +1,8 @@
 #!/usr/bin/env bash
-# Builds the lookup service stand-in, makes its certificate once for this machine (so that every
-# copy of the stand-in shares it) and has Mono trust it in place of any other made for the same name.
+# Makes the lookup service stand-in's certificate once for this user ($HOME/.config/lookupservice,
+# shared by every copy of the stand-in) and has this user's Mono trust it in place of any other
+# made for the same name.
 set -e
-here=$(cd "$(dirname "$0")" && pwd)
-dotnet build -v q -nologo "$here/lookupservice.vbproj" | grep -E "error" && exit 1
 certs="$HOME/.config/lookupservice"
 mkdir -p "$certs"
 if [ ! -f "$certs/cert.pfx" ]; then
@@ -12,7 +11,6 @@ if [ ! -f "$certs/cert.pfx" ]; then
     -keyout "$certs/key.pem" -out "$certs/cert.pem" 2>/dev/null
   openssl pkcs12 -export -passout pass: -inkey "$certs/key.pem" -in "$certs/cert.pem" -out "$certs/cert.pfx"
 fi
-cp "$certs/cert.pfx" "$here/cert.pfx"
 for c in "$HOME"/.config/.mono/certs/Trust/* "$HOME"/.config/.mono/new-certs/Trust/*; do
   [ -f "$c" ] && { openssl x509 -in "$c" -noout -subject 2>/dev/null || openssl x509 -inform DER -in "$c" -noout -subject 2>/dev/null; } \
     | grep -q "CN *= *www.lookupservice.example" && rm -f "$c"
