@@ -40,11 +40,15 @@ Public Module Ui
         If failure IsNot Nothing Then Throw New Exception("UI thread failed: " & failure.Message, failure)
     End Sub
 
-    ' A fresh user starting the program anew: no saved preferences, no state of an earlier run.
+    ' A fresh user starting the program anew: the program's module variables as its start leaves
+    ' them, and no saved preferences.
     Public Sub ResetSettings()
-        globals.LoginStatus = False
-        globals.blSourceIsDGW = False
-        globals.ErrorDescription = Nothing
+        For Each m In GetType(FrmLogin).Assembly.GetTypes().Where(Function(t) t.IsDefined(GetType(CompilerServices.StandardModuleAttribute), False))
+            For Each f In m.GetFields(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).Where(Function(x) Not x.IsLiteral AndAlso Not x.IsInitOnly)
+                f.SetValue(Nothing, If(f.FieldType.IsValueType, Activator.CreateInstance(f.FieldType), Nothing))
+            Next
+            If m.TypeInitializer IsNot Nothing Then m.TypeInitializer.Invoke(Nothing, Nothing)
+        Next
         Try
             DeleteSetting("DesktopChecker")
         Catch ex As Exception
