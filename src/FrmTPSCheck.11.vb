@@ -336,7 +336,7 @@ Partial Public Class FrmTPSCheck
                         txtRowStart.Text = dblBatchId.ToString
 
                         ' release buttons
-                        txtCheckMPS.Enabled = True
+                        TxtCheckNumber.Enabled = True
 
                         ' release memory
                         arrlRow = Nothing

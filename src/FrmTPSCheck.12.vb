@@ -7,7 +7,7 @@ Partial Public Class FrmTPSCheck
 
     Private Sub StartduplicateBatchProcessing()
         ' Errors do not stop this routine; execution moves on to the next line, and the LogError
-        ' calls read Err afterwards to report what failed.
+        ' calls and the closing message read Err afterwards to report what failed.
         On Error Resume Next
         System.Windows.Forms.Application.DoEvents()
 
@@ -121,7 +121,7 @@ Partial Public Class FrmTPSCheck
             'get offset of actual records processed
             CurrentTick = 0
 
-            If CheckApp(oApp) Then Exit Sub
+            If CheckApp(oApp) Then GoTo endscreenDynamics
 
             rRow = Integer.Parse(txtrowstartdup.Text)
 
@@ -154,6 +154,9 @@ Partial Public Class FrmTPSCheck
             strQASLetter = NumberToLetter(QASNumber)
 
             Log("COLUMN Letters: [" & strEmailLetter & "],[" & strRozemailLetter & "],[" & strOtheremailLetter & "],[" & strQASLetter & "]", False)
+            ' An unmapped column (-1) has no letter; that error is expected and cleared here, so
+            ' that Err holds only what fails from here on.
+            Err.Clear()
 
             Dim RemarkCol As Integer
 
@@ -229,7 +232,7 @@ Partial Public Class FrmTPSCheck
                         If rRow.ToString.EndsWith("0") Then
                             txtDupDisplay.Text = "Pre-processing rows : " & rRow
                             System.Windows.Forms.Application.DoEvents()
-                            If CurrentTick.ToString.EndsWith("000") Then
+                            If rRow.ToString.EndsWith("000") Then
                                 ' The paste writes one line per cell down the column. It replaces
                                 ' whatever the user had on the clipboard.
                                 Clipboard.SetDataObject(str1)
@@ -260,7 +263,8 @@ Partial Public Class FrmTPSCheck
                     Do While CurrentTick < intCheckNumber And Not blStopChecking = True And rRow <= RowCount
                         str2 = str2 & CurrentTick & vbCrLf
 
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strEmailLetter).value)
+                        ' "|" never comes out of cleanstring, so it keeps the columns apart.
+                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strEmailLetter).value) & "|"
                         str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strRozemailLetter).value)
                         str1 = str1 & vbCrLf
 
@@ -303,8 +307,8 @@ Partial Public Class FrmTPSCheck
                     Do While CurrentTick < intCheckNumber And Not blStopChecking = True And rRow <= RowCount
                         str2 = str2 & CurrentTick & vbCrLf
 
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strEmailLetter).value)
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strRozemailLetter).value)
+                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strEmailLetter).value) & "|"
+                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strRozemailLetter).value) & "|"
                         str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strOtheremailLetter).value)
 
                         str1 = str1 & vbCrLf
@@ -347,9 +351,9 @@ Partial Public Class FrmTPSCheck
                     Do While CurrentTick < intCheckNumber And Not blStopChecking = True And rRow <= RowCount
                         str2 = str2 & CurrentTick & vbCrLf
 
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strEmailLetter).value)
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strRozemailLetter).value)
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strOtheremailLetter).value)
+                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strEmailLetter).value) & "|"
+                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strRozemailLetter).value) & "|"
+                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strOtheremailLetter).value) & "|"
 
                         str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strQASLetter).value)
 
@@ -463,7 +467,9 @@ Partial Public Class FrmTPSCheck
                         End If
 
                         If ChkDelete.Checked = True Then
-                            oApp.Rows.Item(rRow).clear()
+                            ' Only the sheet's own columns are cleared: the label, key and index
+                            ' beyond them still serve the next row's comparison and the sort back.
+                            oApp.Range(oApp.Cells.Item(rRow, 1), oApp.Cells.Item(rRow, RemarkCol)).clear()
                         End If
                     Else
                         FlagdupCell(oApp, rRow, RemarkCol, 0)
@@ -512,15 +518,23 @@ Partial Public Class FrmTPSCheck
             oRange.Delete()
 
 
-            MsgBox("Dedupe screening done", vbInformation, sAppName)
+            ' A failed paste, sort or cell access leaves its error in Err, and the keys may then be
+            ' stale or missing.
+            If Err.Number <> 0 Then
+                LogError("ERROR: duplicate screening", Err, True)
+                MsgBox("An error occured during the duplicate screening process. The results might not be completely right.", vbExclamation, sAppName)
+            Else
+                MsgBox("Dedupe screening done", vbInformation, sAppName)
+            End If
 
         End If
 
-' Reached by every GoTo and at the normal end. The Exit Sub after CheckApp bypasses it.
+' Reached by every GoTo and at the normal end.
 endscreenDynamics:
 
 
         checkduplicate.Text = "START »"
+        TxtCheckNumber.Enabled = True
         checkduplicate.BackColor = Color.Gainsboro
         LockScreen(False)
 

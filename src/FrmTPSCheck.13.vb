@@ -86,7 +86,11 @@ Partial Public Class FrmTPSCheck
 
                 arrHeaders = Split(sheadersComma, ",")
                 arrColumns = Split(scolumnsComma, ",")
-            Catch
+            Catch ex As Exception
+                ' The lists and the boxes are left as they were, so they still agree.
+                Log("LOADHEADERS   The Excel document cannot be read" + ex.ToString, False)
+                MsgBox("The Excel document cannot be read", MsgBoxStyle.Exclamation, sAppName)
+                Exit Sub
             End Try
 
             ' Only the default start rows 1 and 2 are switched to follow the header setting. Any

@@ -181,14 +181,12 @@ Partial Public Class FrmTPSCheck
         getFileExtension = sSplitString(UBound(sSplitString))
     End Function
     ''' <summary>
-    ''' Splits on the extension text and keeps the part before it. For example, "list.csv" with
-    ''' "xlsx" gives "list." &amp; "xlsx" = "list.xlsx".
+    ''' Replaces the file name's extension, or adds one where it has none. For example, "list.csv"
+    ''' with "xlsx" gives "list.xlsx".
     ''' </summary>
     Public Function switchFileExtensionTo(ByVal sFileName As String, ByVal sExtension As String) As String
-        Dim sSplitString() As String
 
-        sSplitString = Split(sFileName, getFileExtension(sFileName))
-        switchFileExtensionTo = sSplitString(LBound(sSplitString)) & sExtension
+        switchFileExtensionTo = IO.Path.ChangeExtension(sFileName, sExtension)
 
     End Function
 #End Region
@@ -210,8 +208,8 @@ Partial Public Class FrmTPSCheck
                 ColorDialog1.Color = dataGridView.CurrentCell.Style.BackColor
             End If
         End If
-        ColorDialog1.ShowDialog()
-        If IsNothing(dataGridView.SelectedCells) = False Then
+        ' Cancel leaves the cells as they are.
+        If ColorDialog1.ShowDialog() = DialogResult.OK AndAlso IsNothing(dataGridView.SelectedCells) = False Then
             For Each dgCell As DataGridViewCell In dataGridView.SelectedCells
                 dgCell.Style.BackColor = ColorDialog1.Color
             Next
@@ -231,9 +229,6 @@ Partial Public Class FrmTPSCheck
 
     Private Sub OpenWithDesktopChecker()
 
-        btnSaveGrid.Visible = False
-        ExportDataGridToolStripMenuItem.Visible = False
-
         ' Confirmation is asked only when a grid is already loaded, since the import replaces it.
         If blSourceIsDGW AndAlso MsgBoxResult.No = MsgBox("You are about to import a new file. It will delete the current Grid. Are you sure you want to import a new file ?", MsgBoxStyle.YesNo, "Importing a new file") Then
             Exit Sub
@@ -243,6 +238,10 @@ Partial Public Class FrmTPSCheck
         If OpenFileDialog1.ShowDialog = DialogResult.Cancel Then
             Exit Sub
         End If
+        ' The export controls are hidden only once the import goes ahead, so a declined or
+        ' cancelled import leaves them with the grid that is still loaded.
+        btnSaveGrid.Visible = False
+        ExportDataGridToolStripMenuItem.Visible = False
         lblXLfilename.Text = OpenFileDialog1.FileName
 
         switchSource(True)
@@ -250,7 +249,7 @@ Partial Public Class FrmTPSCheck
         ' The row offset from any earlier import must not carry over to the new grid.
         iRowIndexGap = 0
 
-        Select Case IO.Path.GetExtension(lblXLfilename.Text)
+        Select Case LCase(IO.Path.GetExtension(lblXLfilename.Text))
             Case ".xls", ".xlsx"
 
                 openExcelFile()

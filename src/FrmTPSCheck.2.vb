@@ -113,7 +113,7 @@ Partial Public Class FrmTPSCheck
 
         iRowIndexGap = 0
         Dim sFileExtension As String = System.IO.Path.GetExtension(lblXLfilename.Text)
-        Select Case sFileExtension
+        Select Case LCase(sFileExtension)
             Case ".xls", ".xlsx"
                 openExcelFile()
 
@@ -267,15 +267,16 @@ Partial Public Class FrmTPSCheck
         ' Jet 4.0 reads .xls and ACE 12.0 reads .xlsx. With no HDR setting the provider treats the
         ' first sheet row as column names, so that row arrives as DataColumn names rather than
         ' data.
-        If sFileExtension = "xlsx" Then
+        If LCase(sFileExtension) = "xlsx" Then
             sConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source='" & sFileName & "';Extended Properties=Excel 12.0"
         Else
             sConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source='" & sFileName & "';Extended Properties=Excel 8.0"
         End If
 
-        connection = New OleDbConnection(sConnectionString)
-
         Try
+            ' A provider that cannot be had fails here, and is reported as a file that cannot be
+            ' read.
+            connection = New OleDbConnection(sConnectionString)
             ' Open connection with the database.
             connection.Open()
             ' Recevie the data schema and the first table name.
@@ -376,8 +377,12 @@ Partial Public Class FrmTPSCheck
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
-            dataGridView.Columns.Item(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCellsExceptHeader
-            dataGridView.Columns.Item(0).ReadOnly = True
+            ' A file that could not be read leaves the grid without columns.
+            If dataGridView.Columns.Count > 0 Then
+                dataGridView.Columns.Item(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCellsExceptHeader
+                dataGridView.Columns.Item(0).ReadOnly = True
+            End If
+            If Not IsNothing(connection) Then connection.Dispose()
             fProgress.closeProgress()
         End Try
     End Sub
@@ -387,7 +392,7 @@ Partial Public Class FrmTPSCheck
         Dim adapter As New OleDbDataAdapter()
         Dim source As New DataSet
         Dim FileExtension As String = getFileExtension(lblXLfilename.Text)
-        If FileExtension = "xls" Or FileExtension = "xlsx" Then
+        If LCase(FileExtension) = "xls" Or LCase(FileExtension) = "xlsx" Then
             LockScreen(True)
             importExcel(FileExtension, lblXLfilename.Text, dataGridView)
             txtRowStartTPS.Text = "1"
@@ -506,7 +511,6 @@ Partial Public Class FrmTPSCheck
                     TxtCheckNumber.Text = CStr(dataGridView.Rows.Count - 1)
                     txtCheckMPS.Text = CStr(dataGridView.Rows.Count - 1)
                     txtcheckdup.Text = CStr(dataGridView.Rows.Count - 1)
-                    LockScreen(False)
 
                 Catch IOex As System.IO.IOException
                     Log(IOex.ToString, False)
@@ -515,7 +519,9 @@ Partial Public Class FrmTPSCheck
                     MsgBox("Error: the file could not be open properly. The data in the grid might not be exact. Check the settings of the import and try again.")
                     Log(Ex.ToString, False)
                 Finally
+                    LockScreen(False)
                     fProgress.closeProgress()
+                    If Not IsNothing(FReader) Then FReader.Close()
                     FReader = Nothing
                 End Try
                 Log("end try", False)

@@ -3,8 +3,9 @@ Partial Public Class FrmTPSCheck
 
 
     ''' <summary>
-    ''' Grid column 0 is never exported; grid column 1 becomes the first Excel column. Excel is
-    ''' closed and quit on every path that reaches the save step, whether the save worked or not.
+    ''' Grid column 0 is never exported; grid column 1 becomes the first Excel column. The workbook
+    ''' is closed, and an Excel started here is quit, whether the export worked or not; an Excel that
+    ''' was already running is left open with the user's workbooks.
     ''' </summary>
     Public Sub exportExcelFile(ByVal sFileName As String, ByVal blHasHeader As Boolean, ByVal ixLFileFormat As Integer)
         Dim xlApp As Object
@@ -13,6 +14,7 @@ Partial Public Class FrmTPSCheck
         Dim i As Integer, j As Integer
         Dim progressForm As New formProgress
         Dim blSuccess = False
+        Dim blStartedHere = False
 
         progressForm.launchProgress("Saving file...", "File saved!")
         Try
@@ -27,6 +29,7 @@ Partial Public Class FrmTPSCheck
         If IsNothing(xlApp) Then
             Try
                 xlApp = CreateObject("Excel.Application")
+                blStartedHere = True
             Catch Ex As Exception
 
 
@@ -131,7 +134,7 @@ Partial Public Class FrmTPSCheck
             xlwkBook.close
             xlwkBook = Nothing
 
-            xlApp.Quit()
+            If blStartedHere Then xlApp.Quit()
 
             xlApp = Nothing
             If blSuccess Then
@@ -145,6 +148,11 @@ Partial Public Class FrmTPSCheck
             progressForm.setProgress(0, "Error!")
             MessageBox.Show(ex.ToString())
             progressForm.closeProgress()
+            Try
+                If Not IsNothing(xlwkBook) Then xlwkBook.close(False)
+                If blStartedHere Then xlApp.Quit()
+            Catch
+            End Try
         End Try
     End Sub
 

@@ -54,7 +54,8 @@ Partial Public Class FrmTPSCheck
                 ' click be handled.
                 Application.DoEvents()
 
-                'start at
+                'start at; a start row that is not a number is taken as 1
+                If Not IsNumeric(txtrowstartdup.Text) Then txtrowstartdup.Text = "1"
                 startrow = Max(0, Integer.Parse(txtrowstartdup.Text) - 1 + iRowIndexGap)
 
                 'Stop
@@ -123,9 +124,10 @@ Partial Public Class FrmTPSCheck
                     '[2] Sort DGW by the column selected in the first combo (dufirst)
 
                     Log("sorting by column " & icollist(0) & " called " & dataGridView.Columns.Item(icollist(0)).HeaderText)
-                    ' The comparison below only looks at consecutive rows, so rows with equal
-                    ' values in this column must sit next to each other.
-                    dataGridView.Sort(dataGridView.Columns(icollist(0)), ListSortDirection.Ascending)
+                    ' The comparison below only looks at consecutive rows, so rows that
+                    ' RowsAreTheSame finds equal must sit next to each other: the sort is by the
+                    ' cleaned values of every mapped column.
+                    dataGridView.Sort(New DupRowComparer(Me, icollist))
                     Log("sorted")
 
                     '[3] Comparison
@@ -295,7 +297,6 @@ Partial Public Class FrmTPSCheck
                                MsgBoxStyle.Critical, _
                                "Error during duplicate screening process")
                         Log(ex.ToString)
-                        Exit Sub
                     Finally
                         'ENABLE THE STOP BUTTON
                         checkduplicate.Enabled = True
@@ -336,6 +337,30 @@ Partial Public Class FrmTPSCheck
 
         Return tmp
     End Function
+
+    ''' <summary>
+    ''' Orders grid rows by the cleaned values of the mapped columns, in order until -1.
+    ''' </summary>
+    Private Class DupRowComparer
+        Implements IComparer
+
+        Private ReadOnly frm As FrmTPSCheck
+        Private ReadOnly iCols() As Integer
+
+        Public Sub New(ByVal frm As FrmTPSCheck, ByVal iCols() As Integer)
+            Me.frm = frm
+            Me.iCols = iCols
+        End Sub
+
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
+            For Each iCol In iCols
+                If iCol = -1 Then Exit For
+                Dim iOrder = String.CompareOrdinal(frm.cleanDGWCellValue(x.Cells(iCol)), frm.cleanDGWCellValue(y.Cells(iCol)))
+                If iOrder <> 0 Then Return iOrder
+            Next
+            Return 0
+        End Function
+    End Class
 
     ''' <summary>
     ''' Compares the mapped columns in order until it reaches -1. Every compared column must be

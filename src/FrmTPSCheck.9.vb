@@ -30,7 +30,7 @@ Partial Public Class FrmTPSCheck
         sColLetter = NumberToLetter(Integer.Parse(sCol))
 
         ' Each action has its own Try, so one failing cell write does not skip the rest. Errors
-        ' are dropped silently.
+        ' are dropped silently, but for the flag column's, which stop the run.
         Try
             If ChkColor.Checked Then
                 If blTPS Then
@@ -95,8 +95,12 @@ Partial Public Class FrmTPSCheck
                     End If
                 End If
             End If
-        Catch
-
+        Catch ex As Exception
+            ' The flag column cannot be written: the run stops, said once, so that its results
+            ' are not taken as complete.
+            Log("FLAG COLUMN: " & ex.ToString, False)
+            If Not blStopChecking Then MsgBox("The flag column " & txtTPSCol.Text & " cannot be written.", MsgBoxStyle.Exclamation, sAppName)
+            blStopChecking = True
         End Try
 
     End Sub

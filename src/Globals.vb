@@ -216,6 +216,7 @@ Module globals
                 .TopMost = False
 
                 .ShowDialog()
+                .Dispose()
                 Return blTipResult
             End With
         End If
@@ -275,10 +276,12 @@ Module globals
         Try
             Dim procArray() As Process = Process.GetProcesses
             For indx As Integer = 0 To procArray.GetUpperBound(0)
-                ' MainModule throws for processes this one cannot open, which ends the loop. The
-                ' result then holds only the entries before that point, or Nothing if the first
-                ' one failed.
-                sStr = sStr & procArray(indx).ProcessName.ToString & " - " & procArray(indx).MainModule.FileName & vbCrLf
+                ' MainModule throws for processes this one cannot open; those are listed by name.
+                Try
+                    sStr = sStr & procArray(indx).ProcessName.ToString & " - " & procArray(indx).MainModule.FileName & vbCrLf
+                Catch ex As Exception
+                    sStr = sStr & procArray(indx).ProcessName.ToString & vbCrLf
+                End Try
             Next
         Catch ex As Exception
         End Try
@@ -389,6 +392,8 @@ Module globals
             Log("ISWEBACCESSIBLE exception: " & ex.ToString)
             blOk = False
         Finally
+            ' Closing the response gives its connection back to the pool.
+            If Not IsNothing(myWebResponse) Then myWebResponse.Close()
             MyHttpWebRequest = Nothing
         End Try
         Return blOk
@@ -414,7 +419,11 @@ Module globals
             Case "HKEY_CURRENT_CONFIG"
                 oReg = Microsoft.Win32.Registry.CurrentConfig.OpenSubKey(sValuePath, False)
         End Select
-        ReadRegistry = oReg.GetValue(sValue).ToString
+        Try
+            ReadRegistry = oReg.GetValue(sValue).ToString
+        Finally
+            If Not IsNothing(oReg) Then oReg.Close()
+        End Try
     End Function
 
     Public Function ProxySettings() As String

@@ -54,7 +54,10 @@ Public Class frmAbout
                 objs = CreateObject("Excel.Application")
                 objs.Application.Workbooks.Add()
             Catch ex As Exception
-
+                If IsNothing(objs) Then
+                    MsgBox("Excel could not be started.", MsgBoxStyle.Exclamation, sAppName)
+                    Exit Sub
+                End If
             End Try
 
         Else

@@ -4,6 +4,7 @@ Public Class frmDebug
             Clipboard.SetDataObject(txtDebug.Text)
             MsgBox("Text copied to clipboard")
         Catch ex As Exception
+            MsgBox("The text could not be copied to the clipboard. Please try again.", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 

@@ -295,9 +295,10 @@ Partial Public Class FrmTPSCheck
             Else
                 If blRetry Then
                     ' The retry passes the screening type already chosen, so toggling the check
-                    ' boxes during a retry does not change the mode.
-                    TPSPhone = CheckNumberBatch(Phonenumberlist, True, lScreeningType)
+                    ' boxes during a retry does not change the mode. It is tried once, and its
+                    ' result is returned as it stands.
                     Log("Retry CheckNumberBatch")
+                    Return CheckNumberBatch(Phonenumberlist, False, lScreeningType)
                 Else
                     MsgBox("The connection has timed-out." & vbCrLf & "Please check that your internet connection.", vbExclamation)
                     TPSPhone = "ERROR"

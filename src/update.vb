@@ -38,24 +38,31 @@ Module update
         Dim sBaseFolder As String = Path.GetFullPath(DestFolder)
         Dim sTargetPath As String
 
-        For i As Integer = 1 To objZipFile.Size
-            objZipEntry = New ZipEntry(ZipInputStream1.GetNextEntry())
-            sTargetPath = Path.GetFullPath(Path.Combine(sBaseFolder, objZipEntry.Name))
-            If Not sTargetPath.StartsWith(sBaseFolder, StringComparison.OrdinalIgnoreCase) Then
-                Continue For
-            End If
-            objStream = File.OpenWrite(sTargetPath)
+        Try
+            For i As Integer = 1 To objZipFile.Size
+                objZipEntry = New ZipEntry(ZipInputStream1.GetNextEntry())
+                sTargetPath = Path.GetFullPath(Path.Combine(sBaseFolder, objZipEntry.Name))
+                If objZipEntry.IsDirectory OrElse Not sTargetPath.StartsWith(sBaseFolder, StringComparison.OrdinalIgnoreCase) Then
+                    Continue For
+                End If
+                ' A file in a subfolder needs the folder; an existing file is replaced whole.
+                Directory.CreateDirectory(Path.GetDirectoryName(sTargetPath))
+                objStream = File.Create(sTargetPath)
 
-            ' transfert the entry using a trivial code
-            For n As Integer = 1 To objZipEntry.Size
-                Dim b As Byte = ZipInputStream1.ReadByte()
-                objStream.WriteByte(b)
+                ' transfert the entry using a trivial code
+                For n As Integer = 1 To objZipEntry.Size
+                    Dim b As Byte = ZipInputStream1.ReadByte()
+                    objStream.WriteByte(b)
+                Next
+                ' close the output stream
+                objStream.Close()
             Next
-            ' close the output stream
-            objStream.Close()
-        Next
-        ' close the ZipInputStream
-        ZipInputStream1.Close()
+        Finally
+            ' close the streams, the output one too when an entry failed
+            If Not IsNothing(objStream) Then objStream.Close()
+            ZipInputStream1.Close()
+            objZipFile.Close()
+        End Try
     End Sub
     '--------------------------------------------------------------------------------
     Private Sub DownloadUpdate(ByVal sURL As String, ByVal sFileName As String, ByVal sLogin As String, ByVal sPassword As String, ByVal sFolder As String)
@@ -88,7 +95,8 @@ Module update
             Unzip(sLocalFolder & sFileName, sFolder)
 
         Catch ex As Exception
-
+            Log("UPDATE: " & ex.ToString, False)
+            MsgBox("The update could not be downloaded or unpacked.", MsgBoxStyle.Exclamation, sAppName)
         End Try
 
     End Sub

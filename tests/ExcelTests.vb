@@ -69,6 +69,12 @@ Public Class ExcelTests
                        Dim ok = RGB(main.btnColorOK.BackColor.R, main.btnColorOK.BackColor.G, main.btnColorOK.BackColor.B)
                        Assert.Equal({tps, tps, tps, ok}, Enumerable.Range(2, 4).Select(Function(r) Fill(r, 2)))
 
+                       ' A flag column that the sheet rejects stops the run, and says so.
+                       main.txtRowStartTPS.Text = "2"
+                       main.txtTPSCol.Text = "1C"
+                       main.btntpsCheck.PerformClick()
+                       Assert.Contains("The flag column 1C cannot be written.", a.Said)
+
                        ' "TPS" before the number, then the number replaced.
                        main.txtRowStartTPS.Text = "2"
                        main.chkColumnFlag.Checked = False
@@ -142,16 +148,16 @@ Public Class ExcelTests
                        Dim tps = RGB(main.btnColorTPS.BackColor.R, main.btnColorTPS.BackColor.G, main.btnColorTPS.BackColor.B)
                        Assert.Equal(tps, Fill(4, 1))
 
-                       ' On the sheet itself, sorted to the top, the duplicates cleared.
+                       ' On the sheet itself, sorted to the top, every later duplicate cleared.
                        main.chkCopy.Checked = False
                        main.ChkFlag.Checked = False
                        main.ChkReplace.Checked = True
                        main.ChkDelete.Checked = True
-                       OpenWithExcel(s, a, Dups, tab:=2)
+                       OpenWithExcel(s, a, Dups & "SMITH,Leeds" & vbLf, tab:=2)
                        main.dufirst.SelectedIndex = 1
                        main.checkduplicate.PerformClick()
-                       Assert.Equal({"Smith", "Jones", "Brown", Nothing}, Enumerable.Range(2, 4).Select(Function(r) Cell(r, 1)))
-                       Assert.Equal("Duplicate(1)", Cell(2, 4))
+                       Assert.Equal({"Smith", Nothing, Nothing, "Jones", "Brown"}, Enumerable.Range(2, 5).Select(Function(r) Cell(r, 1)))
+                       Assert.Equal({"Duplicate(1)", "Duplicate(1)", "Duplicate(1)", Nothing}, Enumerable.Range(2, 4).Select(Function(r) Cell(r, 4)))
                    End Using
                End Sub)
     End Sub
@@ -166,8 +172,10 @@ Public Class ExcelTests
                        Dim main = s.LogIn("alice", "secret")
                        GridTests.OpenInGrid(main, file, a)
                        main.dataGridView.Rows(0).Cells(2).Style.BackColor = Color.Red
+                       ' A folder whose name is the old extension keeps the file in it.
+                       Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetDirectoryName(file), "txt")).FullName
                        For Each choice In {"1|excel5.xls", "2|excel97.xls", "3|excel2007.txt"}
-                           a.FilePath = choice.Replace("|", "|" & IO.Path.GetDirectoryName(file) & "/")
+                           a.FilePath = choice.Replace("|", "|" & folder & "/")
                            a.Said.Clear()
                            main.btnSaveGrid.PerformClick()
                            Assert.Equal({"Save As", "Data successfully exported!"}, a.Said)

@@ -53,7 +53,8 @@ Public Class GridTests
                    Ui.ResetSettings()
                    Dim csv = TempFile("people.csv", "Name,Phone" & vbLf & """Smith, John"",01632960001" & vbLf & "Jones,01632 960009" & vbLf)
                    Dim other = TempFile("people.txt", """Name"";""Phone""" & vbLf & """Smith; John"";""01632960001""" & vbLf)
-                   Using s As New Lookup("alice;secret;1;100;40;0;0"), a As New Answers(Function(f, t) If(t.Contains("split"), ";", If(t.Contains("delimiting"), """", Nothing)))
+                   Dim decline = False
+                   Using s As New Lookup("alice;secret;1;100;40;0;0"), a As New Answers(Function(f, t) If(t.Contains("split"), ";", If(t.Contains("delimiting"), """", If(decline AndAlso t.StartsWith("You are about to import"), "No", Nothing))))
                        Dim main = s.LogIn("alice", "secret")
                        OpenInGrid(main, csv, a)
                        Dim g = main.dataGridView
@@ -71,6 +72,23 @@ Public Class GridTests
                        OpenInGrid(main, other, a)
                        Assert.Equal({"1", "Smith; John", "01632960001"}, g.Rows(0).Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)))
                        Assert.Equal("Phone", g.Columns(2).HeaderText)
+
+                       ' A declined import keeps the grid and its export.
+                       decline = True
+                       main.OpenFileWithDesktopCheckerToolStripMenuItem.PerformClick()
+                       Assert.True(main.btnSaveGrid.Visible)
+                       decline = False
+
+                       ' A file that fails part way, and an Excel file that cannot be read here,
+                       ' leave the screen usable.
+                       a.FilePath = TempFile("bad.csv", "Name,Phone" & vbLf & "A,1,2,3" & vbLf)
+                       main.OpenFileWithDesktopCheckerToolStripMenuItem.PerformClick()
+                       Assert.StartsWith("Error: the file could not be open properly.", a.Said.Last())
+                       Assert.True(main.menuStrip1.Enabled)
+                       a.FilePath = TempFile("people.XLS", "Name,Phone" & vbLf)
+                       main.OpenFileWithDesktopCheckerToolStripMenuItem.PerformClick()
+                       Assert.True(main.menuStrip1.Enabled)
+                       Assert.False(Application.OpenForms.OfType(Of formProgress)().Any())
                    End Using
                End Sub)
     End Sub

@@ -184,6 +184,17 @@ Public Class MpsDupTests
                        a.Said.Clear()
                        main.checkduplicate.PerformClick()
                        Assert.Equal("At least two of the mapped fields refer to the same column." & vbCrLf & "Please check the mapping.", a.Said.Last())
+
+                       ' Rows equal once cleaned are found wherever their raw text sorts, and an
+                       ' empty start row starts at the first.
+                       OpenDup(s, a, GridTests.TempFile("apart.csv", "Name,City" & vbLf & "Smith,Leeds" & vbLf & "Smith,York" & vbLf & "Smith,Leeds" & vbLf &
+                                                                     " Jones,Hull" & vbLf & "Brown,Hull" & vbLf & "Jones,Hull" & vbLf))
+                       main.ChkDelete.Checked = False
+                       main.chkColumnFlag.Checked = True
+                       main.txtrowstartdup.Text = ""
+                       main.checkduplicate.PerformClick()
+                       Assert.EndsWith(" and 2 potential duplicates found.", a.Said.Last())
+                       Assert.Equal(2, Column(main, "DupFlag").Count(Function(v) v IsNot Nothing))
                    End Using
                End Sub)
     End Sub
@@ -194,8 +205,15 @@ Public Class MpsDupTests
                    Ui.ResetSettings()
                    globals.Frm = Nothing
                    Dim file = GridTests.TempFile("dups.csv", Dups)
+                   Dim cancel = False
                    Using s As New Lookup("alice;secret;1;100;40;0;0"), a As New Answers(Function(f, t)
-                                                                                             If TypeOf f IsNot FrmTPSCheck Then globals.Frm.ColorDialog1.Color = Color.Blue
+                                                                                             If TypeOf f Is FrmTPSCheck Then Return Nothing
+                                                                                             If cancel Then
+                                                                                                 globals.Frm.ColorDialog1.Color = Color.Red
+                                                                                                 f.BeginInvoke(New Action(AddressOf f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick))
+                                                                                                 Return "keep"
+                                                                                             End If
+                                                                                             globals.Frm.ColorDialog1.Color = Color.Blue
                                                                                              Return Nothing
                                                                                          End Function)
                        Dim main = s.LogIn("alice", "secret")
@@ -207,6 +225,16 @@ Public Class MpsDupTests
                        main.changeCellColoursToolStripMenuItem.PerformClick()
                        Assert.Equal(Color.Blue.ToArgb(), main.dataGridView.Rows(1).Cells(1).Style.BackColor.ToArgb())
                        Assert.Equal(Color.Blue.ToArgb(), main.dataGridView.Rows(2).Cells(2).Style.BackColor.ToArgb())
+                       Assert.Equal(Color.Empty, main.dataGridView.Rows(0).Cells(1).Style.BackColor)
+
+                       ' Cancel leaves the colours as they were. (The dialog's window is reused: a tick
+                       ' of the answers' timer first sees it closed.)
+                       cancel = True
+                       Threading.Thread.Sleep(100)
+                       Application.DoEvents()
+                       main.dataGridView.ClearSelection()
+                       main.dataGridView.Rows(0).Cells(1).Selected = True
+                       main.changeCellColoursToolStripMenuItem.PerformClick()
                        Assert.Equal(Color.Empty, main.dataGridView.Rows(0).Cells(1).Style.BackColor)
                    End Using
                End Sub)

@@ -428,10 +428,13 @@ Namespace Excel
             End Set
         End Property
 
+        ' A reference that names no column of the sheet throws, as Excel does.
         Private Shared Function ColumnNumber(ByVal column As Object) As Integer
             If column Is Nothing OrElse TypeOf column Is Reflection.Missing Then Return 1
             Dim text = CStr(column)
-            Return If(IsNumeric(text), CInt(text), Worksheet.ColumnOf(text))
+            Dim n = If(IsNumeric(text), CInt(text), If(text <> "" AndAlso text.All(Function(c) Char.IsLetter(c)), Worksheet.ColumnOf(text), 0))
+            If n < 1 OrElse n > Worksheet.MaxCols Then Throw New ArgumentException("Invalid column reference: " & text)
+            Return n
         End Function
 
         Private Iterator Function Points() As IEnumerable(Of Point)
