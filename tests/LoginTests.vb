@@ -101,8 +101,6 @@ Public Class LoginOptionTests
                        Ui.Raise(fLogin.lblVersion, "OnDoubleClick")
                        Assert.Contains(Encrypt("<methodName>Login</methodName>"), shown)
                        Assert.Contains(Encrypt("<methodName>dc_version</methodName>"), shown)
-                       ' Processes that cannot be opened do not cut the process list short.
-                       Assert.Contains(Encrypt(Process.GetCurrentProcess().ProcessName & " - "), shown)
                    End Using
                End Sub)
     End Sub

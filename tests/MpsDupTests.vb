@@ -67,6 +67,21 @@ Public Class MpsDupTests
                        main.ChkDelete.Checked = True
                        main.btnMPSCheck.PerformClick()
                        Assert.Equal({"", "Smith", "", "Brown"}, Column(main, 1))
+
+                       ' The header row taken back into the grid: a start row that is not a number
+                       ' starts at the first row of data, as 1 does.
+                       OpenMps(s, a, file)
+                       main.chkHeaders.Checked = False
+                       main.txtColName.SelectedIndex = 1
+                       main.txtColInitial.SelectedIndex = 2
+                       main.txtColAddress.SelectedIndex = 3
+                       main.txtColPostcode.SelectedIndex = 4
+                       main.ChkDelete.Checked = False
+                       main.ChkColor.Checked = True
+                       main.txtRowStart.Text = "x"
+                       main.btnMPSCheck.PerformClick()
+                       Assert.Equal("5", main.txtRowStart.Text)
+                       Assert.Equal(Color.Empty, main.dataGridView.Rows(0).Cells(3).Style.BackColor)
                    End Using
                End Sub)
     End Sub
