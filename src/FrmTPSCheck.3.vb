@@ -5,7 +5,7 @@ Partial Public Class FrmTPSCheck
     ''' <summary>
     ''' Grid column 0 is never exported; grid column 1 becomes the first Excel column. The workbook
     ''' is closed, and an Excel started here is quit, whether the export worked or not; an Excel that
-    ''' was already running is left open with the user's workbooks.
+    ''' was already running is left open with the user's workbooks, and its alerts on again.
     ''' </summary>
     Public Sub exportExcelFile(ByVal sFileName As String, ByVal blHasHeader As Boolean, ByVal ixLFileFormat As Integer)
         Dim xlApp As Object
@@ -134,7 +134,7 @@ Partial Public Class FrmTPSCheck
             xlwkBook.close
             xlwkBook = Nothing
 
-            If blStartedHere Then xlApp.Quit()
+            If blStartedHere Then xlApp.Quit() Else xlApp.DisplayAlerts = True
 
             xlApp = Nothing
             If blSuccess Then
@@ -150,7 +150,7 @@ Partial Public Class FrmTPSCheck
             progressForm.closeProgress()
             Try
                 If Not IsNothing(xlwkBook) Then xlwkBook.close(False)
-                If blStartedHere Then xlApp.Quit()
+                If blStartedHere Then xlApp.Quit() Else xlApp.DisplayAlerts = True
             Catch
             End Try
         End Try

@@ -100,11 +100,11 @@ Partial Public Class FrmTPSCheck
                         iRow = 0
 
 
-                        ' Converts the 1-based start row to a grid index. Example: start 10 with
-                        ' gap 2 gives index 11.
                         ' A start row that is not a number is taken as 1, as the box itself does when
                         ' the user leaves it.
                         If Not IsNumeric(Me.txtRowStart.Text) Then Me.txtRowStart.Text = "1"
+                        ' Converts the 1-based start row to a grid index. Example: start 10 with
+                        ' gap 2 gives index 11.
                         iRowIndex = Max(0, Integer.Parse(Me.txtRowStart.Text) - 1 + iRowIndexGap)
                         ' iEndCheck is inclusive and never passes Rows.Count - 2, so the last grid
                         ' row is never read. iCurrentRows still limits how many rows are taken.
