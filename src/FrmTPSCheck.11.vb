@@ -4,7 +4,7 @@ Partial Public Class FrmTPSCheck
 #Region "Mps"
     Private Sub StartMPSBatchProcessing()
 
-        Dim dblBatchId As Long
+        Dim lSheetRow As Long
         Dim lMaxRows As Long
         Dim nAddressesPerCheck As Long = 50
 
@@ -61,16 +61,16 @@ Partial Public Class FrmTPSCheck
                     Dim nCountChecked As Long
                     Dim k As Long
                     Dim lRowsToCheck As Long
-                    Dim lLastCol As Integer
-                    Dim lRow As String
-                    Dim arrlRow As String()
-                    Dim arrPhoneNo As String()
-                    Dim arrFirstnames As String()
+                    Dim lLastRow As Integer
+                    Dim sRowList As String
+                    Dim arrRows As String()
+                    Dim arrMatched As String()
+                    Dim arrKeys As String()
                     Dim lCounter As Integer
                     Dim sCompanyName As String
                     Dim ColAddressText As String
                     Dim ColCodeText As String
-                    Dim sName As String
+                    Dim sKeys As String
                     Dim sResponse As String
                     Dim sFirstnames As String
                     Dim sInitial As String
@@ -119,57 +119,56 @@ Partial Public Class FrmTPSCheck
                         nCountChecked = 0 : lCounter = 0
 
                         ' make sure the App is OK
-                        If CheckApp(oApp) Then GoTo TryAgain
+                        If CheckApp(oApp) Then GoTo endMpsCheck
 
                         ' retrieve starting point
-                        dblBatchId = Integer.Parse(txtRowStart.Text)
+                        lSheetRow = Integer.Parse(txtRowStart.Text)
 
                         Application.DoEvents()
 
                         'address chk
-                        lLastCol = LastCellPosition(nCol, False)
+                        lLastRow = LastCellPosition(nCol, False)
 
-                        ' dblBatchId is the sheet row being read. Each pass of this loop builds
-                        ' and sends one batch.
-                        While nCountChecked < lRowsToCheck And Not (blStopChecking) And dblBatchId <= lLastCol
+                        ' Each pass of this loop builds and sends one batch.
+                        While nCountChecked < lRowsToCheck And Not (blStopChecking) And lSheetRow <= lLastRow
 
                             lCounter = 0
-                            lRow = Nothing
-                            sName = Nothing
-                            lRow = Nothing
+                            sRowList = Nothing
+                            sKeys = Nothing
+                            sRowList = Nothing
                             sFirstnames = Nothing
                             sInitial = Nothing
 
-                            Dim lRowBatch As Long = 0
+                            Dim lColFirstOrInitial As Long = 0
                             Dim FirstNamesGenderList As String = Nothing
                             Dim sGenderLetter As String = Nothing
 
                             If lColFirstnames <> -1 OrElse lColInitials <> -1 Then
                                 'male/female processing
-                                If lColFirstnames <> -1 Then lRowBatch = lColFirstnames
+                                If lColFirstnames <> -1 Then lColFirstOrInitial = lColFirstnames
                                 ' When both columns are mapped, the initials column is the one
                                 ' read.
-                                If lColInitials <> -1 Then lRowBatch = lColInitials
+                                If lColInitials <> -1 Then lColFirstOrInitial = lColInitials
 
                                 ' A batch closes at 50 rows added, at the requested count, on
                                 ' stop, past the last row, or when rows added reach MpsCredits +
                                 ' MpsBalance. The batch is never larger than the credits left.
-                                While lCounter < nAddressesPerCheck AndAlso nCountChecked < lRowsToCheck AndAlso Not (blStopChecking) AndAlso dblBatchId <= lLastCol AndAlso lCounter < (MpsCredits + MpsBalance)
+                                While lCounter < nAddressesPerCheck AndAlso nCountChecked < lRowsToCheck AndAlso Not (blStopChecking) AndAlso lSheetRow <= lLastRow AndAlso lCounter < (MpsCredits + MpsBalance)
 
-                                    If CheckApp(oApp) Then GoTo TryAgain
+                                    If CheckApp(oApp) Then GoTo endMpsCheck
                                     'make sure some values are in the Address and PostCode cells
-                                    If Not IsNothing(CellValue(dblBatchId, lColName)) AndAlso Not IsNothing(CellValue(dblBatchId, nCol)) AndAlso Not IsNothing(CellValue(dblBatchId, lColPostcode)) Then
+                                    If Not IsNothing(CellValue(lSheetRow, lColName)) AndAlso Not IsNothing(CellValue(lSheetRow, nCol)) AndAlso Not IsNothing(CellValue(lSheetRow, lColPostcode)) Then
 
-                                        ColAddressText = Cleantext(CellValue(dblBatchId, nCol))
-                                        ColCodeText = Cleantext(CellValue(dblBatchId, lColPostcode))
-                                        sCompanyName = Cleantext(CellValue(dblBatchId, lColName))
+                                        ColAddressText = Cleantext(CellValue(lSheetRow, nCol))
+                                        ColCodeText = Cleantext(CellValue(lSheetRow, lColPostcode))
+                                        sCompanyName = Cleantext(CellValue(lSheetRow, lColName))
 
                                         If lColInitials <> -1 Then
                                             ' With an initials column only the first character is
                                             ' sent; a firstname column is sent whole.
-                                            sGenderLetter = Mid(Cleantext(CellValue(dblBatchId, lRowBatch)), 1, 1)
+                                            sGenderLetter = Mid(Cleantext(CellValue(lSheetRow, lColFirstOrInitial)), 1, 1)
                                         Else
-                                            sGenderLetter = Cleantext(CellValue(dblBatchId, lRowBatch))
+                                            sGenderLetter = Cleantext(CellValue(lSheetRow, lColFirstOrInitial))
                                         End If
 
                                         If Len(ColAddressText) Then
@@ -178,14 +177,14 @@ Partial Public Class FrmTPSCheck
                                                 ' together in upper case. Keys are comma-separated,
                                                 ' so the position of a key is the only link to its
                                                 ' row.
-                                                sName = sName & UCase(sCompanyName & ColAddressText & ColCodeText) & ","  ' names
-                                                lRow = lRow & dblBatchId.ToString & ","
+                                                sKeys = sKeys & UCase(sCompanyName & ColAddressText & ColCodeText) & ","  ' names
+                                                sRowList = sRowList & lSheetRow.ToString & ","
                                                 FirstNamesGenderList = FirstNamesGenderList & sGenderLetter & ","
                                                 If chkProgression.Checked Then
-                                                    ColorIndexCell(dblBatchId, lRowBatch, 8)
-                                                    ColorIndexCell(dblBatchId, lColName, 8)
-                                                    ColorIndexCell(dblBatchId, nCol, 8)
-                                                    ColorIndexCell(dblBatchId, lColPostcode, 8)
+                                                    ColorIndexCell(lSheetRow, lColFirstOrInitial, 8)
+                                                    ColorIndexCell(lSheetRow, lColName, 8)
+                                                    ColorIndexCell(lSheetRow, nCol, 8)
+                                                    ColorIndexCell(lSheetRow, lColPostcode, 8)
                                                 End If
                                                 lCounter += 1
                                             End If
@@ -195,7 +194,7 @@ Partial Public Class FrmTPSCheck
                                         ' still use up the requested row count.
                                         nCountChecked += 1  'counter of how many addresse checked
                                     End If
-                                    dblBatchId += 1
+                                    lSheetRow += 1
                                 End While
 
                                 'create lists for firstnames and inintials
@@ -205,28 +204,28 @@ Partial Public Class FrmTPSCheck
                             Else
                                 'no male/female processing
 
-                                While lCounter < nAddressesPerCheck AndAlso nCountChecked < lRowsToCheck AndAlso Not (blStopChecking) AndAlso dblBatchId <= lLastCol AndAlso lCounter < (MpsCredits + MpsBalance)
+                                While lCounter < nAddressesPerCheck AndAlso nCountChecked < lRowsToCheck AndAlso Not (blStopChecking) AndAlso lSheetRow <= lLastRow AndAlso lCounter < (MpsCredits + MpsBalance)
 
-                                    If CheckApp(oApp) Then GoTo TryAgain
+                                    If CheckApp(oApp) Then GoTo endMpsCheck
                                     ' When no company name column is mapped, a row does not need a
                                     ' name to be checked.
-                                    If lColName = -1 OrElse Not IsNothing(CellValue(dblBatchId, lColName)) Then
-                                        If Not IsNothing(CellValue(dblBatchId, nCol)) AndAlso Not IsNothing(CellValue(dblBatchId, lColPostcode)) Then
+                                    If lColName = -1 OrElse Not IsNothing(CellValue(lSheetRow, lColName)) Then
+                                        If Not IsNothing(CellValue(lSheetRow, nCol)) AndAlso Not IsNothing(CellValue(lSheetRow, lColPostcode)) Then
                                             sCompanyName = Nothing
-                                            ColAddressText = Cleantext(CellValue(dblBatchId, nCol))
-                                            ColCodeText = Cleantext(CellValue(dblBatchId, lColPostcode))
+                                            ColAddressText = Cleantext(CellValue(lSheetRow, nCol))
+                                            ColCodeText = Cleantext(CellValue(lSheetRow, lColPostcode))
                                             If Not lColName = -1 Then
-                                                sCompanyName = Cleantext(CellValue(dblBatchId, lColName))
+                                                sCompanyName = Cleantext(CellValue(lSheetRow, lColName))
                                             End If
 
                                             If Len(ColAddressText) Then
                                                 If Len(ColCodeText) Then
-                                                    sName = sName & UCase(sCompanyName & ColAddressText & ColCodeText) & ","  ' names
-                                                    lRow = lRow & dblBatchId.ToString & ","
+                                                    sKeys = sKeys & UCase(sCompanyName & ColAddressText & ColCodeText) & ","  ' names
+                                                    sRowList = sRowList & lSheetRow.ToString & ","
                                                     If chkProgression.Checked Then
-                                                        If Not lColName = -1 Then ColorIndexCell(dblBatchId, lColName, 8)
-                                                        ColorIndexCell(dblBatchId, nCol, 8)
-                                                        ColorIndexCell(dblBatchId, lColPostcode, 8)
+                                                        If Not lColName = -1 Then ColorIndexCell(lSheetRow, lColName, 8)
+                                                        ColorIndexCell(lSheetRow, nCol, 8)
+                                                        ColorIndexCell(lSheetRow, lColPostcode, 8)
                                                     End If
                                                     lCounter += 1
                                                 End If
@@ -234,26 +233,26 @@ Partial Public Class FrmTPSCheck
                                             nCountChecked += 1
                                         End If
                                     End If
-                                    dblBatchId += 1
+                                    lSheetRow += 1
                                 End While
                             End If
                             Application.DoEvents()
 
                             ' An empty batch sends no request. The trailing commas are cut off so
                             ' that Split gives no empty last entry.
-                            If Len(sName) Then
-                                sName = Mid(sName, 1, Len(sName) - 1)
-                                lRow = Mid(lRow, 1, Len(lRow) - 1)
+                            If Len(sKeys) Then
+                                sKeys = Mid(sKeys, 1, Len(sKeys) - 1)
+                                sRowList = Mid(sRowList, 1, Len(sRowList) - 1)
 
-                                sResponse = CheckAddressBatch(sName, sFirstnames, sInitial)
+                                sResponse = CheckAddressBatch(sKeys, sFirstnames, sInitial)
                                 If Split(sResponse, "#")(0) = "ERROR" Then
                                     blStopChecking = True
                                 Else
 
                                     ' process response following the request
 
-                                    arrFirstnames = Split(sName, ",")
-                                    arrlRow = Split(lRow, ",")
+                                    arrKeys = Split(sKeys, ",")
+                                    arrRows = Split(sRowList, ",")
                                     ' new processing of return in the form count#range#Branch
 
                                     arrResponse = Split(sResponse, "#")
@@ -262,7 +261,6 @@ Partial Public Class FrmTPSCheck
                                         ' Only the part before the first '#' is matched against
                                         ' the rows below.
                                         sResponse = arrResponse(0)
-                                        Dim sBranch As String = arrResponse(1)
                                         If Err.Number Then Err.Clear()
                                     End If
 
@@ -270,7 +268,7 @@ Partial Public Class FrmTPSCheck
                                     If Len(sResponse) = 0 Then sResponse = ","
 
                                     ' process response
-                                    arrPhoneNo = Split(UCase(sResponse), ",")
+                                    arrMatched = Split(UCase(sResponse), ",")
 
                                     'initials processing
                                     FirstNamesList = Split(sFirstnames, ",")
@@ -285,13 +283,13 @@ Partial Public Class FrmTPSCheck
                                     ' Index k lines up across the names, row numbers and
                                     ' firstname/initial lists because each row adds one entry to
                                     ' all of them together, or to none.
-                                    For k = 0 To UBound(arrFirstnames)
+                                    For k = 0 To UBound(arrKeys)
 
                                         If blHasFirsnames Then sCurrentFirstname = FirstNamesList(k)
                                         If blHasInitials Then sCurrentInitial = InitialsList(k)
 
                                         'checking by initials...
-                                        lPosition = LocationInArrayFirstnames(arrFirstnames(k), arrPhoneNo, sCurrentInitial, sCurrentFirstname)
+                                        lPosition = LocationInArrayFirstnames(arrKeys(k), arrMatched, sCurrentInitial, sCurrentFirstname)
 
                                         ' Every row sent in the batch is either flagged or
                                         ' unflagged, so a mark left by an earlier run is cleared
@@ -299,19 +297,19 @@ Partial Public Class FrmTPSCheck
                                         If lPosition >= 0 Then
                                             ' flag if registered
                                             FlagMPSCell(oApp, lColInitials, lColFirstnames, lColName, lColTitle, _
-                                                       nCol, lColPostcode, arrlRow(k), True, sFlagText)
+                                                       nCol, lColPostcode, arrRows(k), True, sFlagText)
                                             nCountFlagged += 1   'counter of flagged addresses
                                         Else
                                             ' Unflag if not registered
                                             FlagMPSCell(oApp, lColInitials, lColFirstnames, lColName, lColTitle, _
-                                                        nCol, lColPostcode, arrlRow(k), False, sFlagText)
+                                                        nCol, lColPostcode, arrRows(k), False, sFlagText)
                                         End If
                                     Next
 
                                     If chkProgression.Checked Then
                                         ' Selecting the row after the batch keeps the progress in
                                         ' view in Excel.
-                                        SelectCell(dblBatchId, nCol)
+                                        SelectCell(lSheetRow, nCol)
                                     End If
                                 End If
 
@@ -333,21 +331,21 @@ Partial Public Class FrmTPSCheck
                         End If
 
                         ' display last processed row
-                        txtRowStart.Text = dblBatchId.ToString
+                        txtRowStart.Text = lSheetRow.ToString
 
                         ' release buttons
                         TxtCheckNumber.Enabled = True
 
                         ' release memory
-                        arrlRow = Nothing
-                        arrPhoneNo = Nothing
-                        arrFirstnames = Nothing
+                        arrRows = Nothing
+                        arrMatched = Nothing
+                        arrKeys = Nothing
                         sFirstnames = Nothing
                         sInitial = Nothing
-                        lRow = Nothing
+                        sRowList = Nothing
 
                     End If
-                    SelectCell(dblBatchId, nCol)
+                    SelectCell(lSheetRow, nCol)
 
                 End If
 
@@ -362,7 +360,7 @@ Partial Public Class FrmTPSCheck
 
 ' This is reached at the normal end and when CheckApp fails. The button and screen are always
 ' restored here.
-TryAgain:
+endMpsCheck:
         btnMPSCheck.Text = "START »"
         btnMPSCheck.BackColor = Color.Gainsboro
         LockScreen(False)

@@ -47,10 +47,10 @@ Partial Public Class FrmTPSCheck
         tabMPS.Enabled = False
 
         Dim oRange As Object
-        Dim strNumber As String
-        Dim strRozemail As String
-        Dim strOtheremail As String
-        Dim strQAS As String
+        Dim strFirstColNo As String
+        Dim strSecondColNo As String
+        Dim strThirdColNo As String
+        Dim strFourthColNo As String
         ' The later pairs are only compared when the earlier box is filled, so two unmapped boxes
         ' do not count as the same column. The first box is always compared.
         If dufirst.Text = dusecond.Text OrElse dufirst.Text = duthird.Text OrElse dufirst.Text = dufourth.Text OrElse (Not dusecond.Text = Nothing AndAlso (dusecond.Text = duthird.Text OrElse dusecond.Text = dufourth.Text)) OrElse (Not duthird.Text = Nothing AndAlso dufourth.Text = duthird.Text) Then
@@ -68,45 +68,45 @@ Partial Public Class FrmTPSCheck
         ' EndPos is the number of mapped columns and picks the loop below. Unmapped columns get
         ' "-1" up front.
         If Len(dusecond.Text) = 0 Then
-            strRozemail = "-1"
-            strOtheremail = "-1"
-            strQAS = "-1"
+            strSecondColNo = "-1"
+            strThirdColNo = "-1"
+            strFourthColNo = "-1"
 
             EndPos = 1
 
         ElseIf Len(duthird.Text) = 0 Then
-            strOtheremail = "-1"
-            strQAS = "-1"
+            strThirdColNo = "-1"
+            strFourthColNo = "-1"
             EndPos = 2
         ElseIf Len(dufourth.Text) = 0 Then
             'didn't have the key heading but WAS mapped
-            strQAS = "-1"
+            strFourthColNo = "-1"
 
             EndPos = 3
         Else
             EndPos = 4
         End If
 
-        strNumber = arrColumns(dufirst.SelectedIndex)
+        strFirstColNo = arrColumns(dufirst.SelectedIndex)
         LogError("ERROR: setting dufirst", Err, True)
         ' If a lookup for an unmapped box raises an error, On Error Resume Next skips the
         ' assignment and the "-1" set above stays.
-        strRozemail = arrColumns(dusecond.SelectedIndex)
-        strOtheremail = arrColumns(duthird.SelectedIndex)
-        strQAS = arrColumns(dufourth.SelectedIndex)
+        strSecondColNo = arrColumns(dusecond.SelectedIndex)
+        strThirdColNo = arrColumns(duthird.SelectedIndex)
+        strFourthColNo = arrColumns(dufourth.SelectedIndex)
 
-        Dim EmailNumber As Integer
-        Dim RozeNumber As Integer
-        Dim OtherNumber As Integer
-        Dim QASNumber As Integer
+        Dim iFirstCol As Integer
+        Dim iSecondCol As Integer
+        Dim iThirdCol As Integer
+        Dim iFourthCol As Integer
 
-        EmailNumber = Integer.Parse(strNumber)
-        RozeNumber = Integer.Parse(strRozemail)
-        OtherNumber = Integer.Parse(strOtheremail)
-        QASNumber = Integer.Parse(strQAS)
+        iFirstCol = Integer.Parse(strFirstColNo)
+        iSecondCol = Integer.Parse(strSecondColNo)
+        iThirdCol = Integer.Parse(strThirdColNo)
+        iFourthCol = Integer.Parse(strFourthColNo)
 
 
-        Log("COLUMN No: [" & strNumber & "],[" & strRozemail & "],[" & strOtheremail & "],[" & strQAS & "]", False)
+        Log("COLUMN No: [" & strFirstColNo & "],[" & strSecondColNo & "],[" & strThirdColNo & "],[" & strFourthColNo & "]", False)
 
 
         If CDbl(txtcheckdup.Text) <> 0 Then
@@ -142,18 +142,18 @@ Partial Public Class FrmTPSCheck
             Log("Start looping...", False)
 
 
-            Dim strEmailLetter As String
+            Dim strFirstLetter As String
 
-            Dim strRozemailLetter As String
-            Dim strOtheremailLetter As String
-            Dim strQASLetter As String
+            Dim strSecondLetter As String
+            Dim strThirdLetter As String
+            Dim strFourthLetter As String
 
-            strEmailLetter = NumberToLetter(EmailNumber)
-            strRozemailLetter = NumberToLetter(RozeNumber)
-            strOtheremailLetter = NumberToLetter(OtherNumber)
-            strQASLetter = NumberToLetter(QASNumber)
+            strFirstLetter = NumberToLetter(iFirstCol)
+            strSecondLetter = NumberToLetter(iSecondCol)
+            strThirdLetter = NumberToLetter(iThirdCol)
+            strFourthLetter = NumberToLetter(iFourthCol)
 
-            Log("COLUMN Letters: [" & strEmailLetter & "],[" & strRozemailLetter & "],[" & strOtheremailLetter & "],[" & strQASLetter & "]", False)
+            Log("COLUMN Letters: [" & strFirstLetter & "],[" & strSecondLetter & "],[" & strThirdLetter & "],[" & strFourthLetter & "]", False)
             ' An unmapped column (-1) has no letter; that error is expected and cleared here, so
             ' that Err holds only what fails from here on.
             Err.Clear()
@@ -166,25 +166,25 @@ Partial Public Class FrmTPSCheck
             ' = 6, so keys land in column J and indexes in column K.
             RemarkCol = oApp.UsedRange.Column + oApp.UsedRange.Columns.Count - 1
 
-            Dim str1 As String
-            Dim str2 As String
+            Dim strKeys As String
+            Dim strIndexes As String
 
             If chkHeaders.Checked = True Then
                 'toggled for headers retained
 
                 'create a blank placeholder to fill later for real header
 
-                str1 = "*" & vbCrLf
+                strKeys = "*" & vbCrLf
                 ' The "*" key and "-1" index fill row 1 so that pasted lines stay level with their
                 ' source rows. "-1" also sorts ahead of every real index, which counts up from 0.
-                str2 = "-1" & vbCrLf
+                strIndexes = "-1" & vbCrLf
                 'address -5 duplicate
                 oApp.Cells.Item(1, RemarkCol + 2).value = "duplicate" '1000 list
 
             Else
 
-                str1 = Nothing
-                str2 = Nothing
+                strKeys = Nothing
+                strIndexes = Nothing
             End If
 
 
@@ -213,12 +213,12 @@ Partial Public Class FrmTPSCheck
                     'set out according key heading
 
                     Do While CurrentTick < intCheckNumber And Not blStopChecking = True And rRow <= RowCount
-                        ' str2 records each row's position in reading order so the sheet can be
+                        ' strIndexes records each row's position in reading order so the sheet can be
                         ' sorted back later.
-                        str2 = str2 & CurrentTick & vbCrLf
+                        strIndexes = strIndexes & CurrentTick & vbCrLf
 
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strEmailLetter).value)
-                        str1 = str1 & vbCrLf
+                        strKeys = strKeys & cleanstring(oApp.Cells.Item(rRow.ToString, strFirstLetter).value)
+                        strKeys = strKeys & vbCrLf
 
                         ' The current row is already appended, so it goes out with the final flush
                         ' after the loop.
@@ -235,15 +235,15 @@ Partial Public Class FrmTPSCheck
                             If rRow.ToString.EndsWith("000") Then
                                 ' The paste writes one line per cell down the column. It replaces
                                 ' whatever the user had on the clipboard.
-                                Clipboard.SetDataObject(str1)
+                                Clipboard.SetDataObject(strKeys)
                                 oApp.Cells.Item(batchTick * 1000 + 1, RemarkCol + 4).select()
                                 oApp.Paste()
-                                Clipboard.SetDataObject(str2)
+                                Clipboard.SetDataObject(strIndexes)
                                 oApp.Cells.Item(batchTick * 1000 + 1, RemarkCol + 5).select()
                                 oApp.Paste()
 
-                                str1 = Nothing
-                                str2 = Nothing
+                                strKeys = Nothing
+                                strIndexes = Nothing
 
                                 batchTick = batchTick + 1
 
@@ -261,12 +261,12 @@ Partial Public Class FrmTPSCheck
 
 
                     Do While CurrentTick < intCheckNumber And Not blStopChecking = True And rRow <= RowCount
-                        str2 = str2 & CurrentTick & vbCrLf
+                        strIndexes = strIndexes & CurrentTick & vbCrLf
 
                         ' "|" never comes out of cleanstring, so it keeps the columns apart.
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strEmailLetter).value) & "|"
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strRozemailLetter).value)
-                        str1 = str1 & vbCrLf
+                        strKeys = strKeys & cleanstring(oApp.Cells.Item(rRow.ToString, strFirstLetter).value) & "|"
+                        strKeys = strKeys & cleanstring(oApp.Cells.Item(rRow.ToString, strSecondLetter).value)
+                        strKeys = strKeys & vbCrLf
 
 
                         If rRow >= RowCount Or blStopChecking = True Then
@@ -281,15 +281,15 @@ Partial Public Class FrmTPSCheck
                             If rRow.ToString.EndsWith("000") Then
 
 
-                                Clipboard.SetDataObject(str1)
+                                Clipboard.SetDataObject(strKeys)
                                 oApp.Cells.Item(batchTick * 1000 + 1, RemarkCol + 4).select()
                                 oApp.Paste()
-                                Clipboard.SetDataObject(str2)
+                                Clipboard.SetDataObject(strIndexes)
                                 oApp.Cells.Item(batchTick * 1000 + 1, RemarkCol + 5).select()
                                 oApp.Paste()
 
-                                str1 = Nothing
-                                str2 = Nothing
+                                strKeys = Nothing
+                                strIndexes = Nothing
 
                                 batchTick = batchTick + 1
                             End If
@@ -305,13 +305,13 @@ Partial Public Class FrmTPSCheck
 
 
                     Do While CurrentTick < intCheckNumber And Not blStopChecking = True And rRow <= RowCount
-                        str2 = str2 & CurrentTick & vbCrLf
+                        strIndexes = strIndexes & CurrentTick & vbCrLf
 
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strEmailLetter).value) & "|"
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strRozemailLetter).value) & "|"
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strOtheremailLetter).value)
+                        strKeys = strKeys & cleanstring(oApp.Cells.Item(rRow.ToString, strFirstLetter).value) & "|"
+                        strKeys = strKeys & cleanstring(oApp.Cells.Item(rRow.ToString, strSecondLetter).value) & "|"
+                        strKeys = strKeys & cleanstring(oApp.Cells.Item(rRow.ToString, strThirdLetter).value)
 
-                        str1 = str1 & vbCrLf
+                        strKeys = strKeys & vbCrLf
 
 
                         If rRow >= RowCount Or blStopChecking = True Then
@@ -325,15 +325,15 @@ Partial Public Class FrmTPSCheck
                             System.Windows.Forms.Application.DoEvents()
                             If rRow.ToString.EndsWith("000") Then
 
-                                Clipboard.SetDataObject(str1)
+                                Clipboard.SetDataObject(strKeys)
                                 oApp.Cells.Item(batchTick * 1000 + 1, RemarkCol + 4).select()
                                 oApp.Paste()
-                                Clipboard.SetDataObject(str2)
+                                Clipboard.SetDataObject(strIndexes)
                                 oApp.Cells.Item(batchTick * 1000 + 1, RemarkCol + 5).select()
                                 oApp.Paste()
 
-                                str1 = Nothing
-                                str2 = Nothing
+                                strKeys = Nothing
+                                strIndexes = Nothing
 
                                 batchTick = batchTick + 1
                             End If
@@ -349,15 +349,15 @@ Partial Public Class FrmTPSCheck
 
 
                     Do While CurrentTick < intCheckNumber And Not blStopChecking = True And rRow <= RowCount
-                        str2 = str2 & CurrentTick & vbCrLf
+                        strIndexes = strIndexes & CurrentTick & vbCrLf
 
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strEmailLetter).value) & "|"
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strRozemailLetter).value) & "|"
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strOtheremailLetter).value) & "|"
+                        strKeys = strKeys & cleanstring(oApp.Cells.Item(rRow.ToString, strFirstLetter).value) & "|"
+                        strKeys = strKeys & cleanstring(oApp.Cells.Item(rRow.ToString, strSecondLetter).value) & "|"
+                        strKeys = strKeys & cleanstring(oApp.Cells.Item(rRow.ToString, strThirdLetter).value) & "|"
 
-                        str1 = str1 & cleanstring(oApp.Cells.Item(rRow.ToString, strQASLetter).value)
+                        strKeys = strKeys & cleanstring(oApp.Cells.Item(rRow.ToString, strFourthLetter).value)
 
-                        str1 = str1 & vbCrLf
+                        strKeys = strKeys & vbCrLf
 
                         If rRow >= RowCount Or blStopChecking = True Then
                             'stop when we reach end of email reached confirm when empty email database reached
@@ -370,15 +370,15 @@ Partial Public Class FrmTPSCheck
                             System.Windows.Forms.Application.DoEvents()
                             If rRow.ToString.EndsWith("000") Then
 
-                                Clipboard.SetDataObject(str1)
+                                Clipboard.SetDataObject(strKeys)
                                 oApp.Cells.Item(batchTick * 1000 + 1, RemarkCol + 4).select()
                                 oApp.Paste()
-                                Clipboard.SetDataObject(str2)
+                                Clipboard.SetDataObject(strIndexes)
                                 oApp.Cells.Item(batchTick * 1000 + 1, RemarkCol + 5).select()
                                 oApp.Paste()
 
-                                str1 = Nothing
-                                str2 = Nothing
+                                strKeys = Nothing
+                                strIndexes = Nothing
 
                                 batchTick = batchTick + 1
                             End If
@@ -392,13 +392,13 @@ Partial Public Class FrmTPSCheck
 
             'flush buffer for last number of rows
 
-            Clipboard.SetDataObject(str1)
+            Clipboard.SetDataObject(strKeys)
 
             'address -3 temp header
             oApp.Cells.Item(batchTick * 1000 + 1, RemarkCol + 4).select()
             oApp.Paste()
 
-            Clipboard.SetDataObject(str2)
+            Clipboard.SetDataObject(strIndexes)
 
             'address -4 temp header
             oApp.Cells.Item(batchTick * 1000 + 1, RemarkCol + 5).select()
@@ -407,13 +407,13 @@ Partial Public Class FrmTPSCheck
             oApp.Cells.Item("1", RemarkCol + 4).select() 'address
 
             oRange = oApp.Range(NumberToLetter(RemarkCol + 4) & "2")
-            Dim orangeJob As Object
-            orangeJob = oApp.Range(NumberToLetter(RemarkCol + 5) & "2")
+            Dim oIndexKey As Object
+            oIndexKey = oApp.Range(NumberToLetter(RemarkCol + 5) & "2")
 
             ' Sorts by the joined key, then by the original index. Equal keys become adjacent and
             ' keep their first-seen order, because the scan below only compares each row with the
             ' one above.
-            oApp.Columns.Sort(oRange, 1, orangeJob, , 1, , , 0, 1, False, 1, , 0)
+            oApp.Columns.Sort(oRange, 1, oIndexKey, , 1, , , 0, 1, False, 1, , 0)
             rRow = Integer.Parse(txtrowstartdup.Text)
             CurrentTick = 0
             lFoundRow = 0
@@ -501,9 +501,9 @@ Partial Public Class FrmTPSCheck
                 ' Brings the labelled rows together, ordered by label text and then by original
                 ' index. Labels compare as text, so "Duplicate(10)" sorts before "Duplicate(2)".
                 oRange = oApp.Range(NumberToLetter(RemarkCol + 2) & "2")
-                orangeJob = oApp.Range(NumberToLetter(RemarkCol + 5) & "2")
+                oIndexKey = oApp.Range(NumberToLetter(RemarkCol + 5) & "2")
 
-                oApp.Columns.Sort(oRange, 1, orangeJob, , 1, , , 0, 1, False, 1, , 0)
+                oApp.Columns.Sort(oRange, 1, oIndexKey, , 1, , , 0, 1, False, 1, , 0)
             Else
 
                 ' Restores the original row order from the saved indexes.

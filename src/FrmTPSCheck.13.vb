@@ -7,7 +7,6 @@ Partial Public Class FrmTPSCheck
     ''' </summary>
     Private Function cleanstring(ByVal s As String) As String
         Dim lWord As Integer
-        Dim i As Integer
         Dim lAscii As Integer
         Dim StartLetter, EndLetter As Integer
         Dim StartNumber, EndNumber As Integer

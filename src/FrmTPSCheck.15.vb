@@ -27,9 +27,9 @@ Partial Public Class FrmTPSCheck
         SetAddressOptions()
 
         '************************************************************
-        ' Search for an opened workbook matching Dialog1Ediak filename
+        ' Search for an opened workbook matching the dialog's filename
         ' If found then switch oApp to its activesheet
-        ' Else open Dialog1Ediak file then assign it to oApp
+        ' Else open the dialog's file then assign it to oApp
         '************************************************************
         Try
             ' Reuses a running Excel instance if there is one, and starts a new one only when none

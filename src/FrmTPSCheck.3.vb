@@ -71,7 +71,6 @@ Partial Public Class FrmTPSCheck
             ' Cell values are collected here and written in one Value2 assignment below. One call
             ' per cell over COM would be far slower on large grids.
             Dim oData(dataGridView.Rows.Count - 1, dataGridView.Columns.Count - 1) As String
-            Dim iColor(dataGridView.Rows.Count - 1, dataGridView.Columns.Count - 1) As Integer
             Dim row As DataGridViewRow
             i = 0
 
@@ -192,9 +191,7 @@ Partial Public Class FrmTPSCheck
     Private Sub StartBatchDGWProcessing()
         Dim iBatchSize As Long = 100
         Dim i As Integer
-        Dim rownum As Integer
         Dim iTotalTPSFound As Integer = 0
-        Dim iTotalDNCFound As Integer = 0
 
         Dim iCheckNumber As Integer
         Dim iStart As Integer
@@ -270,20 +267,20 @@ Partial Public Class FrmTPSCheck
 
                     If iStart <= dataGridView.Rows.Count - 1 Then
                         Dim sQuery As String
-                        Dim iExploser As Integer
+                        Dim k As Integer
 
-                        Dim sList() As String
-                        Dim iLineResult() As String
-                        Dim iResult() As String
+                        Dim arrCols() As String
+                        Dim arrNumbers() As String
+                        Dim arrRows() As String
                         Dim sBatch() As String
-                        Dim sBatchedRow() As String
-                        Dim sBatchedCol() As String
+                        Dim sMatchedNumbers() As String
+                        Dim sMatchedFlags() As String
 
                         Do While i < iCheckNumber And iStart <= iEnd And Not blStopChecking
                             Dim iNumber As Integer = 0
                             Dim sNumber As String = Nothing
-                            Dim iRow As String = Nothing
-                            Dim iCol As String = Nothing
+                            Dim sRows As String = Nothing
+                            Dim sCols As String = Nothing
 
                             If lMinimumCredit > TpsBalance + TpsCredits Then
                                 MsgBox("Not enough credits")
@@ -302,11 +299,11 @@ Partial Public Class FrmTPSCheck
                                     ' The row is still passed over, but it does not count towards
                                     ' i.
                                     If Len(sValue) > 8 Then
-                                        ' sNumber, iRow and iCol are parallel comma lists: the
+                                        ' sNumber, sRows and sCols are parallel comma lists: the
                                         ' k-th entry of each refers to the same cell.
                                         sNumber = sNumber & sValue & ","
-                                        iRow = iRow & iStart.ToString() & ","
-                                        iCol = iCol & iTelephone.ToString() & ","
+                                        sRows = sRows & iStart.ToString() & ","
+                                        sCols = sCols & iTelephone.ToString() & ","
                                         iNumber = iNumber + 1
                                         i = i + 1
                                     End If
@@ -323,8 +320,8 @@ Partial Public Class FrmTPSCheck
                             If Len(sNumber) <> 0 Then
                                 ' Removes the trailing comma each list gets from the loop above.
                                 sNumber = Mid(sNumber, 1, Len(sNumber) - 1)
-                                iCol = Mid(iCol, 1, Len(iCol) - 1)
-                                iRow = Mid(iRow, 1, Len(iRow) - 1)
+                                sCols = Mid(sCols, 1, Len(sCols) - 1)
+                                sRows = Mid(sRows, 1, Len(sRows) - 1)
 
                                 sQuery = CheckNumberBatch(sNumber, False, -1)
 
@@ -337,25 +334,25 @@ Partial Public Class FrmTPSCheck
                                     ' and a flag sits at the same position as its matched number.
                                     sBatch = Split(sQuery, "#")
 
-                                    sBatchedRow = Split(sBatch(0), ",")
-                                    sBatchedCol = Split(sBatch(1), ",")
+                                    sMatchedNumbers = Split(sBatch(0), ",")
+                                    sMatchedFlags = Split(sBatch(1), ",")
 
-                                    iLineResult = Split(sNumber, ",")
-                                    iResult = Split(iRow, ",")
-                                    sList = Split(iCol, ",")
+                                    arrNumbers = Split(sNumber, ",")
+                                    arrRows = Split(sRows, ",")
+                                    arrCols = Split(sCols, ",")
 
-                                    For iExploser = 0 To UBound(iLineResult)
+                                    For k = 0 To UBound(arrNumbers)
 
-                                        If IsInArray(iLineResult(iExploser), sBatchedRow) Then
+                                        If IsInArray(arrNumbers(k), sMatchedNumbers) Then
                                             Dim j As Long
-                                            j = Array.IndexOf(sBatchedRow, iLineResult(iExploser))
+                                            j = Array.IndexOf(sMatchedNumbers, arrNumbers(k))
                                             ' The register flag is taken from the matched number's
                                             ' position in the reply, not from its position in the
                                             ' batch sent.
-                                            FlagTPSCellDGW(dataGridView, Integer.Parse(sList(iExploser)), Integer.Parse(iResult(iExploser)), True, sBatchedCol(j))
+                                            FlagTPSCellDGW(dataGridView, Integer.Parse(arrCols(k)), Integer.Parse(arrRows(k)), True, sMatchedFlags(j))
                                             iTotalTPSFound += 1
                                         Else
-                                            FlagTPSCellDGW(dataGridView, Integer.Parse(sList(iExploser)), Integer.Parse(iResult(iExploser)), False)
+                                            FlagTPSCellDGW(dataGridView, Integer.Parse(arrCols(k)), Integer.Parse(arrRows(k)), False)
                                         End If
                                     Next
                                 End If

@@ -57,31 +57,31 @@ Partial Public Class FrmTPSCheck
                 ElseIf CheckMapping() Then
 
                     Dim iRow As Integer
-                    Dim strRowsList, strTPSList, strResults, strError As String
-                    Dim arrList(), arrRows(), arrKeys(), arrTPS(), arrFirsts(), arrInits() As String
+                    Dim strRowsList, strKeysList, strResults, strError As String
+                    Dim arrList(), arrRows(), arrKeys(), arrMatched(), arrFirsts(), arrInits() As String
                     Dim iRowIndex As Long
-                    Dim iEndCheck, iAddressbarColNum, iPostcodebarColNum, iInitbarColNum,
-                        iFirstbarColNum, iNameColNum, iCountMPS As Integer
-                    Dim strMapBarcode, strDGWName, strBarcode, strAdd, strFirstname, strFirsts, strInits, strKeys As String
-                    Dim iTPSAdded As Integer = 0
+                    Dim iEndCheck, iAddressColNum, iPostcodeColNum, iInitialColNum,
+                        iFirstnameColNum, iNameColNum, iCountMPS As Integer
+                    Dim strInitial, strDGWName, strPostcode, strAdd, strFirstname, strFirsts, strInits, strKeys As String
+                    Dim iMPSFound As Integer = 0
 
                     iCountMPS = 0
                     blStopChecking = False
 
-                    iAddressbarColNum = Me.txtColAddress.SelectedIndex
-                    iPostcodebarColNum = Me.txtColPostcode.SelectedIndex
-                    iInitbarColNum = Me.txtColInitial.SelectedIndex
-                    iFirstbarColNum = Me.txtColFirstname.SelectedIndex
+                    iAddressColNum = Me.txtColAddress.SelectedIndex
+                    iPostcodeColNum = Me.txtColPostcode.SelectedIndex
+                    iInitialColNum = Me.txtColInitial.SelectedIndex
+                    iFirstnameColNum = Me.txtColFirstname.SelectedIndex
                     iNameColNum = Me.txtColName.SelectedIndex
 
                     'Test if initial is mapped
-                    If Len(txtColInitial.Text) = 0 Then iInitbarColNum = -1
+                    If Len(txtColInitial.Text) = 0 Then iInitialColNum = -1
 
-                    If Len(Me.txtColFirstname.Text) = 0 Then iFirstbarColNum = -1
+                    If Len(Me.txtColFirstname.Text) = 0 Then iFirstnameColNum = -1
                     iFullNameCol = -1
 
                     'equally only flag fields that are mapped
-                    Me.blInitialCheck = (Not (iInitbarColNum = -1))
+                    Me.blInitialCheck = (Not (iInitialColNum = -1))
 
                     ' Any non-zero number counts as True here; zero and negatives were already
                     ' rejected above.
@@ -122,7 +122,7 @@ Partial Public Class FrmTPSCheck
 
                             iRow = 0
                             strRowsList = Nothing
-                            strTPSList = Nothing
+                            strKeysList = Nothing
                             strRowsList = Nothing
                             strFirsts = Nothing
                             strInits = Nothing
@@ -132,51 +132,51 @@ Partial Public Class FrmTPSCheck
 
                                 ' iFullNameCol is -1 at this point, so every row in range enters
                                 ' here and counts toward the requested number.
-                                If iNameColNum <= 0 OrElse iFullNameCol <= 0 OrElse (Not IsNothing(dataGridView.Rows(iRowIndex).Cells(iNameColNum).Value) AndAlso Not IsNothing(dataGridView.Rows(iRowIndex).Cells(iAddressbarColNum).Value) AndAlso Not IsNothing(dataGridView.Rows(iRowIndex).Cells(iPostcodebarColNum).Value)) Then
+                                If iNameColNum <= 0 OrElse iFullNameCol <= 0 OrElse (Not IsNothing(dataGridView.Rows(iRowIndex).Cells(iNameColNum).Value) AndAlso Not IsNothing(dataGridView.Rows(iRowIndex).Cells(iAddressColNum).Value) AndAlso Not IsNothing(dataGridView.Rows(iRowIndex).Cells(iPostcodeColNum).Value)) Then
                                     strDGWName = Nothing
                                     strFirstname = Nothing
-                                    strMapBarcode = Nothing
+                                    strInitial = Nothing
                                     If iNameColNum <> -1 Then
                                         strDGWName = Me.Cleantext(CStr(dataGridView.Rows(iRowIndex).Cells(iNameColNum).Value))
                                     End If
 
-                                    strAdd = Me.Cleantext("" & dataGridView.Rows(iRowIndex).Cells(iAddressbarColNum).Value)
-                                    strBarcode = Me.Cleantext("" & dataGridView.Rows(iRowIndex).Cells(iPostcodebarColNum).Value)
+                                    strAdd = Me.Cleantext("" & dataGridView.Rows(iRowIndex).Cells(iAddressColNum).Value)
+                                    strPostcode = Me.Cleantext("" & dataGridView.Rows(iRowIndex).Cells(iPostcodeColNum).Value)
 
-                                    If iInitbarColNum <> -1 Then
+                                    If iInitialColNum <> -1 Then
                                         ' Only the first character of the initial is sent.
-                                        strMapBarcode = Mid(Me.Cleantext(dataGridView.Rows(iRowIndex).Cells(iInitbarColNum).Value & ""), 1, 1)
+                                        strInitial = Mid(Me.Cleantext(dataGridView.Rows(iRowIndex).Cells(iInitialColNum).Value & ""), 1, 1)
                                     End If
 
-                                    If iFirstbarColNum <> -1 Then
-                                        strFirstname = Me.Cleantext(dataGridView.Rows(iRowIndex).Cells(iFirstbarColNum).Value & "")
+                                    If iFirstnameColNum <> -1 Then
+                                        strFirstname = Me.Cleantext(dataGridView.Rows(iRowIndex).Cells(iFirstnameColNum).Value & "")
                                     End If
 
                                     ' A mapped name must be non-empty, and address and postcode
                                     ' always must be, or the row is counted but not sent.
                                     If Len(strDGWName) <> 0 OrElse (iNameColNum <= 0 AndAlso iFullNameCol <= 0) Then
 
-                                        If Len(strAdd) <> 0 AndAlso Len(strBarcode) <> 0 Then
-                                            Log("ADD INFO TO THE LISTS // " & strDGWName & strAdd & strBarcode, False)
+                                        If Len(strAdd) <> 0 AndAlso Len(strPostcode) <> 0 Then
+                                            Log("ADD INFO TO THE LISTS // " & strDGWName & strAdd & strPostcode, False)
                                             iCountMPS = iCountMPS + 1
                                             ' The key joins cleaned name, address and postcode
                                             ' with no separator. Example: "Smith", "1 High St" and
                                             ' "AB1 2CD" give "SMITH1 HIGH STAB1 2CD".
-                                            strKeys = UCase(strDGWName & strAdd & strBarcode)
+                                            strKeys = UCase(strDGWName & strAdd & strPostcode)
                                             ' Keys, row indices, first names and initials build
                                             ' parallel comma lists that must stay aligned by
                                             ' position. A value containing a comma would shift
                                             ' every later entry.
-                                            strTPSList = strTPSList & strKeys & ","
+                                            strKeysList = strKeysList & strKeys & ","
                                             strRowsList = strRowsList & iRowIndex.ToString & ","
                                             ' Empty first names still add a comma, which keeps
                                             ' this list aligned with the keys.
-                                            If iFirstbarColNum <> -1 Then
+                                            If iFirstnameColNum <> -1 Then
                                                 strFirsts = strFirsts & strFirstname & ","
                                             End If
 
-                                            If iInitbarColNum <> -1 Then
-                                                strInits = strInits & strMapBarcode & ","
+                                            If iInitialColNum <> -1 Then
+                                                strInits = strInits & strInitial & ","
                                             End If
 
                                             iRow = iRow + 1
@@ -198,11 +198,11 @@ Partial Public Class FrmTPSCheck
 
                             Application.DoEvents()
                             'END of batch preperation, call function
-                            If Len(strTPSList) <> 0 Then
+                            If Len(strKeysList) <> 0 Then
                                 ' Drops the trailing comma before sending.
-                                strTPSList = Mid(strTPSList, 1, Len(strTPSList) - 1)
+                                strKeysList = Mid(strKeysList, 1, Len(strKeysList) - 1)
                                 strRowsList = Mid(strRowsList, 1, Len(strRowsList) - 1)
-                                strResults = CheckAddressBatch(strTPSList, strFirsts, strInits)
+                                strResults = CheckAddressBatch(strKeysList, strFirsts, strInits)
 
                                 ' A service error ends the whole run, not just this batch.
                                 If Split(strResults, "#")(0) = "ERROR" Then
@@ -211,7 +211,7 @@ Partial Public Class FrmTPSCheck
 
                                     ' arrRows holds the keys and arrKeys the grid row indices, in
                                     ' the same order.
-                                    arrRows = Split(strTPSList, ",")
+                                    arrRows = Split(strKeysList, ",")
                                     arrKeys = Split(strRowsList, ",")
 
                                     ' The reply has the form "results#error". With no "#", reading
@@ -227,13 +227,13 @@ Partial Public Class FrmTPSCheck
                                         End If
                                     End If
 
-                                    ' An empty reply becomes ",", so arrTPS holds empty strings
+                                    ' An empty reply becomes ",", so arrMatched holds empty strings
                                     ' instead of being an empty array.
                                     If Len(strResults) = 0 Then
                                         strResults = ","
                                     End If
 
-                                    arrTPS = Split(UCase(strResults), ",")
+                                    arrMatched = Split(UCase(strResults), ",")
                                     arrFirsts = Split(strFirsts, ",")
                                     arrInits = Split(strInits, ",")
 
@@ -255,15 +255,15 @@ Partial Public Class FrmTPSCheck
                                         End If
 
 
-                                        iFirstNumber = LocationInArrayFirstnames(arrRows(i), arrTPS, i2, i1)
+                                        iFirstNumber = LocationInArrayFirstnames(arrRows(i), arrMatched, i2, i1)
                                         ' A non-negative position means the key, with its first
                                         ' name or initial, was among the matches.
                                         If iFirstNumber >= 0 Then
                                             'MPS addresses found
-                                            FlagMPSDGWCell(oApp, iInitbarColNum, iFirstbarColNum, iNameColNum, iFullNameCol, iAddressbarColNum, iPostcodebarColNum, arrKeys(i), True, strCheck)
-                                            iTPSAdded = iTPSAdded + 1
+                                            FlagMPSDGWCell(oApp, iInitialColNum, iFirstnameColNum, iNameColNum, iFullNameCol, iAddressColNum, iPostcodeColNum, arrKeys(i), True, strCheck)
+                                            iMPSFound = iMPSFound + 1
                                         Else
-                                            FlagMPSDGWCell(oApp, iInitbarColNum, iFirstbarColNum, iNameColNum, iFullNameCol, iAddressbarColNum, iPostcodebarColNum, arrKeys(i), False, strCheck)
+                                            FlagMPSDGWCell(oApp, iInitialColNum, iFirstnameColNum, iNameColNum, iFullNameCol, iAddressColNum, iPostcodeColNum, arrKeys(i), False, strCheck)
                                         End If
                                     Next
                                 End If
@@ -272,7 +272,7 @@ Partial Public Class FrmTPSCheck
                                 blStopChecking = True
                             End If
                             ' Shows rows sent / matches found.
-                            Me.txtMPSChecked.Text = CStr(iCountMPS) & " / " & iTPSAdded & " " & strCheck
+                            Me.txtMPSChecked.Text = CStr(iCountMPS) & " / " & iMPSFound & " " & strCheck
 
                             If Me.chkProgression.Checked Then
                                 ' Keeps the current row about 15 rows below the top of the view.
@@ -284,9 +284,9 @@ Partial Public Class FrmTPSCheck
 
 
                         If iCountMPS > 0 Then
-                            If iTPSAdded > 1 Then
-                                MsgBox(iCountMPS & " rows checked and " & iTPSAdded & " " & strCheck & " addresses found.")
-                            ElseIf iTPSAdded = 1 Then
+                            If iMPSFound > 1 Then
+                                MsgBox(iCountMPS & " rows checked and " & iMPSFound & " " & strCheck & " addresses found.")
+                            ElseIf iMPSFound = 1 Then
                                 MsgBox(iCountMPS & " rows checked and 1 " & strCheck & " address found.")
                             Else
                                 MsgBox(iCountMPS & " rows checked and no " & strCheck & " addresses found.")
@@ -299,7 +299,7 @@ Partial Public Class FrmTPSCheck
 
                         Me.txtCheckMPS.Enabled = True
                         arrKeys = Nothing
-                        arrTPS = Nothing
+                        arrMatched = Nothing
                         arrRows = Nothing
                         strFirsts = Nothing
                         strInits = Nothing
@@ -541,33 +541,31 @@ Partial Public Class FrmTPSCheck
     ''' </summary>
     Private Function sortLowOrderRows(ByVal col As Microsoft.VisualBasic.Collection) As Microsoft.VisualBasic.Collection
 
-        Dim idx(col.Count - 1) As Integer
+        Dim colSorted As New Microsoft.VisualBasic.Collection
 
-        Dim rtr As New Microsoft.VisualBasic.Collection
-
-        Dim bl As Boolean
-        Dim idx1 As Long
+        Dim blInserted As Boolean
+        Dim lPosition As Long
 
         ' Insertion sort into a new collection; the input is left unchanged. The strict "<" keeps
         ' equal ids in input order. Example: ids 5, 3, 8 come out 3, 5, 8.
         For Each item As Integer In col
-            bl = False
-            idx1 = 0
-            For Each item2 As Integer In rtr
-                idx1 = idx1 + 1
+            blInserted = False
+            lPosition = 0
+            For Each item2 As Integer In colSorted
+                lPosition = lPosition + 1
                 If Integer.Parse(CStr(dataGridView.Rows(item).Cells(0).Value)) < Integer.Parse(CStr(dataGridView.Rows(item2).Cells(0).Value)) Then
-                    bl = True
-                    ' Before is 1-based, matching idx1, which is counted from 1.
-                    rtr.Add(item, Before:=idx1)
+                    blInserted = True
+                    ' Before is 1-based, matching lPosition, which is counted from 1.
+                    colSorted.Add(item, Before:=lPosition)
                     Exit For
                 End If
             Next
-            If Not bl Then
-                rtr.Add(item)
+            If Not blInserted Then
+                colSorted.Add(item)
             End If
         Next
 
-        Return rtr
+        Return colSorted
 
     End Function
 

@@ -11,7 +11,6 @@ Partial Public Class FrmTPSCheck
     Private Function LastCellPosition(ByVal iCol As Integer, Optional ByVal blRow As Boolean = False) As Integer
         Dim sColumn As String
         Dim iLastRow As Integer
-        Dim blSegYn As Boolean = False
 
         If (IsNothing(oApp)) Then
             Log("LASTCELLPOSITION: No Excel file found", False)
@@ -19,27 +18,25 @@ Partial Public Class FrmTPSCheck
             Return 0
         End If
 
-        If blSegYn = False Then
-            Try
-                'Get the last used row in that column
-                If blRow Then
-                    sColumn = "IV" & iCol.ToString
-                    ' When blRow is set, this returns a column number, not a row. It starts at
-                    ' column IV of row iCol and moves left (-4159 is xlToLeft) to the last used
-                    ' cell in that row.
-                    iLastRow = oApp.Range(sColumn).End(-4159).Column
-                Else
-                    ' This starts at the bottom row of the sheet and moves up (-4162 is xlUp) to
-                    ' the last non-empty cell in the column. That row bounds the batch loop. If it
-                    ' returns 0, no rows are checked.
-                    iLastRow = oApp.Cells(oApp.Rows.Count, iCol).End(-4162).Row
-                End If
+        Try
+            'Get the last used row in that column
+            If blRow Then
+                sColumn = "IV" & iCol.ToString
+                ' When blRow is set, this returns a column number, not a row. It starts at
+                ' column IV of row iCol and moves left (-4159 is xlToLeft) to the last used
+                ' cell in that row.
+                iLastRow = oApp.Range(sColumn).End(-4159).Column
+            Else
+                ' This starts at the bottom row of the sheet and moves up (-4162 is xlUp) to
+                ' the last non-empty cell in the column. That row bounds the batch loop. If it
+                ' returns 0, no rows are checked.
+                iLastRow = oApp.Cells(oApp.Rows.Count, iCol).End(-4162).Row
+            End If
 
-            Catch ex As Exception
-                Log("No Excel document found:   " & ex.ToString, False)
-                MsgBox("No Excel document found", MsgBoxStyle.Exclamation, sAppName)
-            End Try
-        End If
+        Catch ex As Exception
+            Log("No Excel document found:   " & ex.ToString, False)
+            MsgBox("No Excel document found", MsgBoxStyle.Exclamation, sAppName)
+        End Try
 
         Return iLastRow
     End Function
@@ -104,8 +101,8 @@ Partial Public Class FrmTPSCheck
 
     Private Sub StartBatchProcessing()
 
-        Dim TmpNumber As Long = 100
-        Dim TmpColumn As String
+        Dim lNumbersPerCall As Long = 100
+        Dim sTelephoneCol As String
         Dim numChecks As Long = 0
 
         If chkTPS.Checked Then numChecks = numChecks + 1
@@ -122,11 +119,11 @@ Partial Public Class FrmTPSCheck
             blStopChecking = True
             RefreshCredits()
         Else
-            Dim tmpNumborow As Long = 0
-            tmpNumborow = Int64.Parse(TxtCheckNumber.Text)
+            Dim lNumberToCheck As Long = 0
+            lNumberToCheck = Int64.Parse(TxtCheckNumber.Text)
             ' A failed parse shows up only through Err here. This exit comes before LockScreen, so
             ' there is nothing to restore.
-            If (Err.Number <> 0 OrElse tmpNumborow <= 0) Then
+            If (Err.Number <> 0 OrElse lNumberToCheck <= 0) Then
                 TxtCheckNumber.Text = "0"
                 Exit Sub
             End If
@@ -134,14 +131,13 @@ Partial Public Class FrmTPSCheck
             tabMPS.Enabled = False
             tabdup.Enabled = False
 
-            TmpColumn = arrColumns(cmbTelephone.SelectedIndex)
+            sTelephoneCol = arrColumns(cmbTelephone.SelectedIndex)
             If chkColumnFlag.Checked = False AndAlso ChkReplace.Checked = False AndAlso ChkColor.Checked = False AndAlso ChkFlag.Checked = False AndAlso ChkDelete.Checked = False Then
                 MsgBox("Please select at least one flagging option", MsgBoxStyle.Exclamation)
                 ' The form is resized so the options panel is visible.
                 Me.Height = PanelOptions.Top + PanelOptions.Height + 35
                 PanelOptions.Visible = True
             Else
-                Dim iRowCount As Integer = 0
                 Dim iRowCheck As Integer
                 Dim iValuesCheck As Integer
                 Dim iTelephoneCol As Integer
@@ -156,7 +152,6 @@ Partial Public Class FrmTPSCheck
 
                     Dim iBatchSize As Integer
                     iBatchSize = Integer.Parse(TxtCheckNumber.Text)
-                    Dim iTmpRowNumber As Integer = 0
                     Dim iTemCount As Integer = 0
                     Dim sNumber As String
                     Dim sNumbers As String
@@ -165,7 +160,7 @@ Partial Public Class FrmTPSCheck
 
                     If CheckApp(oApp) Then GoTo endd
                     iStartRow = Integer.Parse(txtRowStartTPS.Text)
-                    iTelephoneCol = Integer.Parse(TmpColumn)
+                    iTelephoneCol = Integer.Parse(sTelephoneCol)
                     oApp.Cells.Item(iStartRow.ToString, iTelephoneCol).select()
                     Dim iLastRow As Integer = LastCellPosition(iTelephoneCol)
 
@@ -183,10 +178,10 @@ Partial Public Class FrmTPSCheck
                             blStopChecking = True
                         End If
 
-                        ' One server call carries at most TmpNumber (100) numbers. The last
+                        ' One server call carries at most lNumbersPerCall (100) numbers. The last
                         ' condition adds a number only if credits cover it on every ticked
                         ' register. With 2 registers and 7 credits, it queues 3 numbers.
-                        Do While iValuesCheck < TmpNumber AndAlso iRowCheck < iBatchSize AndAlso blStopChecking = False AndAlso iStartRow <= iLastRow AndAlso (iValuesCheck + 1) * numChecks <= TpsBalance + TpsCredits
+                        Do While iValuesCheck < lNumbersPerCall AndAlso iRowCheck < iBatchSize AndAlso blStopChecking = False AndAlso iStartRow <= iLastRow AndAlso (iValuesCheck + 1) * numChecks <= TpsBalance + TpsCredits
                             'All condition are met...
                             If Not IsNothing(oApp.Cells.Item(iStartRow.ToString, NumberToLetter(iTelephoneCol))) Then
                                 sNumber = CleanNumber(oApp.Cells.Item(iStartRow, cellSelction).value)
@@ -196,7 +191,7 @@ Partial Public Class FrmTPSCheck
                                 If Len(sNumber) > 8 Then
                                     sNumbers &= sNumber & ","
                                     sRowNmbr &= iStartRow.ToString & ","
-                                    sColMbr &= TmpColumn & ","
+                                    sColMbr &= sTelephoneCol & ","
                                     If chkProgression.Checked = True Then
                                         ' Queued cells are coloured before submission, so the
                                         ' sheet shows progress while the server call runs.

@@ -510,7 +510,6 @@ Module globals
 
 #Region "ENCRYPT/DECRYPT STRINGS"
     Public Function Encrypt(ByVal sValue As String) As String
-        Dim Temp As String
         Dim i As Integer
         Dim TStr As String = Nothing
         Dim sStr As String = Nothing

@@ -9,8 +9,6 @@ Partial Public Class FrmTPSCheck
 
         ' Forces en-US so the settings below parse the same way whatever the user's regional
         ' format.
-        Dim c As CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
-
         Try
             Log("Setting culture to en-US")
             System.Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
