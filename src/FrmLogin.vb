@@ -224,8 +224,7 @@ Public Class FrmLogin
 
 
         Dim u As String
-        Dim sSkipChek As String
-        Dim sPP As String
+        Dim sPPassword As String
         Dim sPPort As String
         Dim sPUser As String
         Dim sProxy As String
@@ -242,15 +241,14 @@ Public Class FrmLogin
         lblCopyright.Text = "Copyright © " & Now.Year & " Selrarex Ltd"
 
         u = GetSetting("DesktopChecker", "Preferences", "Username", "")
-        sSkipChek = GetSetting("DesktopChecker", "Preferences", "SkipConnCheck", "Y")
-        sPP = GetSetting("DesktopChecker", "Preferences", "ProxyPassword", "")
+        sPPassword = GetSetting("DesktopChecker", "Preferences", "ProxyPassword", "")
         sPPort = GetSetting("DesktopChecker", "Preferences", "ProxyPort", "")
         sPUser = GetSetting("DesktopChecker", "Preferences", "ProxyUser", "")
         sProxy = GetSetting("DesktopChecker", "Preferences", "Proxy", "")
         sDefaultProxy = GetSetting("DesktopChecker", "Preferences", "DefaultProxy", "")
 
         txtLogin.Text = u
-        txtProxyPass.Text = sPP
+        txtProxyPass.Text = sPPassword
         txtProxyPort.Text = sPPort
         txtProxyUser.Text = sPUser
         txtProxy.Text = sProxy
