@@ -109,19 +109,19 @@ Partial Public Class FrmTPSCheck
                 End If
 
                 Dim splitfilename() As String
-                Dim last_name As String
+                Dim sFileName As String
                 splitfilename = Split(lblXLfilename.Text, "\")
 
                 ' This is the text after the last "\", or the whole text if there is none. When
                 ' the credit check returns False, nothing is compared and the display is cleared.
-                last_name = splitfilename(UBound(splitfilename))
+                sFileName = splitfilename(UBound(splitfilename))
 
                 'TEST SINCE THIS woRKS ONLY IN BATCH PROCESSING
-                If CheckDedupeCredits(last_name, stoprow) = True Then
+                If CheckDedupeCredits(sFileName, stoprow) = True Then
 
                     txtDupDisplay.Text = "Initializing..."
 
-                    '[2] Sort DGW by the column selected in the first combo (dufirst)
+                    '[2] Sort DGW by the mapped columns
 
                     Log("sorting by column " & icollist(0) & " called " & dataGridView.Columns.Item(icollist(0)).HeaderText)
                     ' The comparison below only looks at consecutive rows, so rows that
