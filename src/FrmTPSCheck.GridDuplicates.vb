@@ -352,10 +352,23 @@ Partial Public Class FrmTPSCheck
             Me.iCols = iCols
         End Sub
 
+        Private ReadOnly rowKeys As New Dictionary(Of Object, String())
+
+        ' A row is compared many times during the sort, so its cleaned values are made once.
+        Private Function RowKey(ByVal row As DataGridViewRow) As String()
+            Dim sKey() As String = Nothing
+            If Not rowKeys.TryGetValue(row, sKey) Then
+                sKey = iCols.TakeWhile(Function(iCol) iCol <> -1).Select(Function(iCol) frm.cleanDGWCellValue(row.Cells(iCol))).ToArray()
+                rowKeys.Add(row, sKey)
+            End If
+            Return sKey
+        End Function
+
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
-            For Each iCol In iCols
-                If iCol = -1 Then Exit For
-                Dim iOrder = String.CompareOrdinal(frm.cleanDGWCellValue(x.Cells(iCol)), frm.cleanDGWCellValue(y.Cells(iCol)))
+            Dim sKeyX() As String = RowKey(x)
+            Dim sKeyY() As String = RowKey(y)
+            For i As Integer = 0 To sKeyX.Length - 1
+                Dim iOrder = String.CompareOrdinal(sKeyX(i), sKeyY(i))
                 If iOrder <> 0 Then Return iOrder
             Next
             Return 0
