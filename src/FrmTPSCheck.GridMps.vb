@@ -100,9 +100,9 @@ Partial Public Class FrmTPSCheck
                         iRow = 0
 
 
-                        ' A start row that is not a number is taken as 1, as the box itself does when
-                        ' the user leaves it.
-                        If Not IsNumeric(Me.txtRowStart.Text) Then Me.txtRowStart.Text = "1"
+                        ' A start row that is not a number is taken as 1, by the rule the box itself
+                        ' applies when the user leaves it.
+                        txtRowStart_Validated(Me.txtRowStart, EventArgs.Empty)
                         ' Converts the 1-based start row to a grid index. Example: start 10 with
                         ' gap 2 gives index 11.
                         iRowIndex = Max(0, Integer.Parse(Me.txtRowStart.Text) - 1 + iRowIndexGap)
